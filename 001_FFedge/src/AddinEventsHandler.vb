@@ -826,7 +826,7 @@ Public Class AddinEventsHandler
 					foundRevisions = SelRevisionsForm.FindRevisions(assyDoc.DokuBez, System.IO.Path.GetExtension(assyDoc.Filename))
 					' When no revisions are found, the current revision alone is listed, so each
 					' link has at least one entry.
-					If (foundRevisions.Length = 0) Then
+					If (foundRevisions Is Nothing OrElse foundRevisions.Length = 0) Then
 						foundRevisions = New SelRevisionControl.Revision() {New SelRevisionControl.Revision(assyDoc.RevBez, assyDoc.Filename)}
 					End If
 					al.Add(New SelRevisionsForm.Link(assyDoc.Filename, assyDoc.DokuBez, foundRevisions, occ))
@@ -857,7 +857,7 @@ Public Class AddinEventsHandler
 					occDoc = DirectCast(link.ModelDocument, SolidEdgeFramework.SolidEdgeDocument)
 					draftDoc = New FFDocument(occDoc)
 					foundRevisions = SelRevisionsForm.FindRevisions(draftDoc.DokuBez, System.IO.Path.GetExtension(draftDoc.Filename))
-					If (foundRevisions.Length = 0) Then
+					If (foundRevisions Is Nothing OrElse foundRevisions.Length = 0) Then
 						foundRevisions = New SelRevisionControl.Revision() {New SelRevisionControl.Revision(draftDoc.RevBez, draftDoc.Filename)}
 					End If
 					al.Add(New SelRevisionsForm.Link(draftDoc.Filename, draftDoc.DokuBez, foundRevisions, link))

@@ -1,5 +1,6 @@
 Imports SolidEdgeConstants
 Imports SolidEdgeFramework
+Imports DocumentTypeConstants = SolidEdgeConstants.DocumentTypeConstants
 Imports System.Data.SqlClient
 
 Module Data

@@ -74,7 +74,7 @@ Friend Class FileForm
         ButtonOK.Enabled = (TextBoxFilename.Text <> "")
         ' The uniqueness check is offered only when the database is reachable. An empty name
         ' disables both buttons.
-        ButtonCheckDB.Enabled = (TextBoxFilename.Text <> "") AndAlso Data.Data.IsDataAvailable(False)
+        ButtonCheckDB.Enabled = (TextBoxFilename.Text <> "") AndAlso Data.IsDataAvailable(False)
     End Sub
     Private Sub ButtonCheckDB_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonCheckDB.Click
         CheckDB(True)
@@ -182,7 +182,7 @@ Friend Class FileForm
     ''' </summary>
     Private Sub FileForm_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ButtonOriginalFolder.Tag = sOriginalFolder
-        If Data.Data.IsDataAvailable Then
+        If Data.IsDataAvailable Then
             ' Default Folder holen
             If Data.Config.AsString(FastFinderCommons.Configuration.ConfigItem.WorkingDirWatch) <> "" Then
                 ButtonWatchFolder.Tag = Data.Config.AsString(FastFinderCommons.Configuration.ConfigItem.WorkingDirWatch)

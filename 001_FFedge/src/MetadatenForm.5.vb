@@ -1,6 +1,7 @@
 Imports System.Runtime.InteropServices
 Imports FastFinderCommons.FilterTypes
 Imports FastFinderCommons.GARRIVAN
+Imports FastFinderCommons.DLM
 
 Partial Friend Class MetadatenForm
     Inherits System.Windows.Forms.Form

@@ -129,7 +129,7 @@ Friend Class NewRevisionForm
                                         GenerateRevisionSimple = ReplaceCharAt(aSC, aIndex, "a"c)
                                         Exit Function
                                     Case Else
-                                        GenerateRevisionSimple = ReplaceCharAt(aSC, aIndex, Chr(Asc(OrigRevBez(aIndex)) + 1))
+                                        GenerateRevisionSimple = ReplaceCharAt(aSC, aIndex, Chr(AscW(OrigRevBez(aIndex)) + 1))
                                         Exit Function
                                 End Select
 
@@ -141,7 +141,7 @@ Friend Class NewRevisionForm
                                         GenerateRevisionSimple = ReplaceCharAt(aSC, aIndex, "A"c)
                                         Exit Function
                                     Case Else
-                                        GenerateRevisionSimple = ReplaceCharAt(aSC, aIndex, Chr(Asc(OrigRevBez(aIndex)) + 1))
+                                        GenerateRevisionSimple = ReplaceCharAt(aSC, aIndex, Chr(AscW(OrigRevBez(aIndex)) + 1))
                                         Exit Function
                                 End Select
 

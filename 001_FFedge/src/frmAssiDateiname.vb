@@ -3,7 +3,7 @@ Imports FastFinderCommons
 Imports FastFinderCommons.Configuration
 Imports FFedge.Data
 
-Friend Class frmAssiDateiname
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> Friend Class frmAssiDateiname
 
     Private lGenFilename As String
     Private lErweiterung As String = ""

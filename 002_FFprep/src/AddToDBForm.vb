@@ -67,6 +67,32 @@ Public Class AddToDBForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The progress page adds the selected files as soon as it shows and then moves on to the
+    ''' result page by itself.
+    ''' </summary>
+    Private Sub AddToDBForm_PageActive(ByVal Sender As Object, ByVal Page As System.Windows.Forms.TabPage)
+        If Page Is PageProgress Then
+            Try
+                StartAddFiles()
+            Catch ex As Exception
+                ExceptionBox("Unerwarteter Ausnahmefehler beim Hinzufügen der Dateien.", ex)
+            End Try
+            CurrentPage = PageSuccess
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The files that failed become the selection again and run through the progress page once
+    ''' more; StartAddFiles empties the result lists before it starts.
+    ''' </summary>
+    Private Sub ButtonRetryErrors_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        For Each ErrorFile As FileError In AddErrorFiles
+            SelectedFilesList.Add(ErrorFile.Filename)
+        Next
+        CurrentPage = PageProgress
+    End Sub
+
 #Region " Dateien auswählen "
 
     Private Sub ButtonAddFiles_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonAddFiles.Click
@@ -1329,8 +1355,8 @@ Public Class AddToDBForm
 
     Private AddErrorFiles As New ArrayList
     Private AddedFiles As New ArrayList
-    Private PreviewsCreatedCount As Integer
-    Private PreviewsErrors As ArrayList
+    Private PreviewsCreatedCount As Integer = -1
+    Private PreviewsErrors As New ArrayList
 
     ''' <summary>
     ''' One added file together with its DokID.

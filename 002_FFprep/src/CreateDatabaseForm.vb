@@ -101,6 +101,58 @@ Public Class CreateDatabaseForm
         End If
     End Sub
 
+    ''' <summary>
+    ''' The progress page runs its three steps as soon as it shows: the database with its two files
+    ''' in the chosen folder, the tables, then the roles with their grants. After the last step the
+    ''' success page follows; an error is shown and the page stays, with only "Zurück" open.
+    ''' </summary>
+    Private Sub CreateDatabaseForm_PageActive(ByVal Sender As Object, ByVal Page As System.Windows.Forms.TabPage)
+        If Page Is PageProgress Then
+            CanGoNext = False
+            CanGoPrevious = False
+            Try
+                Dim NewDLM As New DLM
+                NewDLM.ServerName = _Server.Name
+                CreateDatabase(NewDLM, Me.TextBoxDBFolder.Text)
+                Try
+                    CreateTables(NewDLM.sqlConnection)
+                Finally
+                    NewDLM.sqlConnection.Close()
+                End Try
+                CreateRoles(_Server)
+            Catch ex As Exception
+                Utils.ExceptionBox("Unerwarteter Fehler beim Erstellen der Datenbank.", ex)
+                CanGoPrevious = True
+                Exit Sub
+            End Try
+            CurrentPage = PageSuccess
+        ElseIf Page Is PageSuccess Then
+            ' The database exists now; going back would only try to create it again.
+            CanGoPrevious = False
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Step 1: CREATE DATABASE on the server's master database, with the data file DBFileName and
+    ''' the log file DBLogFileName in Folder. Names and paths cannot be parameters in this
+    ''' statement, so quotes in the path are doubled.
+    ''' </summary>
+    Private Sub CreateDatabase(ByVal NewDLM As DLM, ByVal Folder As String)
+        Me.DisplayProgress(True, 1)
+        Dim Builder As New SqlClient.SqlConnectionStringBuilder(NewDLM.sqlConnection.ConnectionString)
+        Builder.InitialCatalog = "master"
+        Using conn As New SqlClient.SqlConnection(Builder.ConnectionString)
+            conn.Open()
+            Dim sql As String = String.Format("CREATE DATABASE [{0}] ON (NAME = N'{1}', FILENAME = N'{2}') LOG ON (NAME = N'{3}', FILENAME = N'{4}')", _
+                DLM.DatabaseName, _
+                System.IO.Path.GetFileNameWithoutExtension(DBFileName), System.IO.Path.Combine(Folder, DBFileName).Replace("'", "''"), _
+                System.IO.Path.GetFileNameWithoutExtension(DBLogFileName), System.IO.Path.Combine(Folder, DBLogFileName).Replace("'", "''"))
+            Dim cmd As New SqlClient.SqlCommand(sql, conn)
+            cmd.ExecuteNonQuery()
+        End Using
+        Me.DisplayProgress(False, 1)
+    End Sub
+
     Private Sub ResetProgress()
         Me.LabelStep1.Font = Me.Font
         Me.LabelStep2.Font = Me.Font

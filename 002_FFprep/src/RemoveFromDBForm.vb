@@ -249,12 +249,38 @@ Public Class RemoveFromDBForm
 
     Protected Overrides Function GetPreviousPage() As System.Windows.Forms.Control
         ' Back from the success page skips the progress page, so the deletion is not run again.
-        If Me.Page(True) Is PageSuccess Then
+        If Me.CurrentPage(True) Is PageSuccess Then
             Return PageSelectFiles
         Else
             Return MyBase.GetPreviousPage()
         End If
     End Function
+
+    ''' <summary>
+    ''' The progress page removes the selected files as soon as it shows and then moves on to the
+    ''' result page by itself.
+    ''' </summary>
+    Private Sub RemoveFromDBForm_PageActive(ByVal Sender As Object, ByVal Page As System.Windows.Forms.TabPage)
+        If Page Is PageProgress Then
+            Try
+                DoRemoveFiles()
+            Catch ex As Exception
+                Utils.ExceptionBox("Unerwarteter Ausnahmefehler beim Entfernen der Dateien.", ex)
+            End Try
+            CurrentPage = PageSuccess
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' The files that failed become the selection again and run through the progress page once
+    ''' more; DoRemoveFiles empties the error list before it starts.
+    ''' </summary>
+    Private Sub ButtonRetryErrors_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        For Each ErrorFile As AddToDBForm.FileError In ErrorsList
+            AddToSelection(ErrorFile.Filename)
+        Next
+        CurrentPage = PageProgress
+    End Sub
 
     Private Sub DoRemoveFiles()
         ' One step per file, e.g. 250 files give Maximum 250, reached after the last increment

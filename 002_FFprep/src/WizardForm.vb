@@ -106,6 +106,29 @@ Public Class WizardForm
 
 #Region " Methods and Functions "
 
+    ''' <summary>
+    ''' Shows the wizard modally from FirstPage. Returns True when it is closed with "Fertig" on
+    ''' LastPage, False when it is cancelled or closed earlier.
+    ''' </summary>
+    Protected Function Execute() As Boolean
+        CurrentPage = FirstPage
+        Return ShowDialog() = Windows.Forms.DialogResult.OK
+    End Function
+
+    ''' <summary>
+    ''' FinishPage lets the page check its input first; Cancel keeps the wizard on that page.
+    ''' </summary>
+    Private Sub ButtonNext_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        Dim Cancel As Boolean = False
+        RaiseEvent FinishPage(Me, CurrentPage, Cancel)
+        If Cancel Then Exit Sub
+        CurrentPage(True) = GetNextPage()
+    End Sub
+
+    Private Sub ButtonPrevious_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+        CurrentPage(False) = CType(GetPreviousPage(), System.Windows.Forms.TabPage)
+    End Sub
+
     Protected Overridable Function GetNextPage() As System.Windows.Forms.TabPage
         Return PagesControl.TabPages(CurrentPage.TabIndex + 1)
     End Function
