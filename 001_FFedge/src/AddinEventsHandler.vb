@@ -15,7 +15,7 @@ Public Class AddinEventsHandler
 	''' Because of On Error Resume Next, a failed cast or a missing connection point leaves
 	''' connectionPoint Nothing. The add-in then receives no command events and no error surfaces.
 	''' </summary>
-	Friend Sub New(ByVal AddInInstance As AddIn)
+	Friend Sub New(ByVal AddInInstance As SolidEdgeFramework.AddIn)
 		Dim icpc As System.Runtime.InteropServices.ComTypes.IConnectionPointContainer
 		Dim riid As System.Guid
 		''''''''''''''''''''''''''''''''''''''''''''''''''

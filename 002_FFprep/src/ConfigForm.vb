@@ -11,6 +11,7 @@ Imports FFCommons.ConstStrings
 Imports FFCommons.NamespaceNames
 Imports rmDbs
 Imports System.Data.SqlClient
+Imports SortOrder = System.Windows.Forms.SortOrder
 Imports FastFinderCommons.Utils
 Imports SldWorks = SolidEdgeFramework
 Imports SqlWorks = SQLDMO
@@ -350,7 +351,7 @@ Partial Public Class ConfigForm
 
         With ComboBoxGroup
             .Items.Clear()
-            For Each Status As UserGroup In [Enum].GetValues(GetType(UserGroup))
+            For Each Status As UserGroup In [Enum].GetValues(GetType(UserGroup)).Cast(Of UserGroup)().Distinct()
                 ' Items.Add returns the new index, and it is cast to UserGroup. Enum.GetValues
                 ' yields the values sorted ascending, so the assert holds only while UserGroup
                 ' runs 0, 1, 2 … with no gaps. Only then does a combo index equal its group value.
@@ -757,7 +758,7 @@ Partial Public Class ConfigForm
             Try
                 Dim UserGroup As String
                 ' Enum values go through Byte, and groups without a role name are skipped.
-                For Each v As Byte In System.Enum.GetValues(GetType(FastFinderCommons.Configuration.UserGroup))
+                For Each v As Byte In System.Enum.GetValues(GetType(FastFinderCommons.Configuration.UserGroup)).Cast(Of FastFinderCommons.Configuration.UserGroup)().Distinct()
                     Select Case CType(v, FastFinderCommons.Configuration.UserGroup)
                         Case FastFinderCommons.Configuration.UserGroup.Anwender
                             UserGroup = "DLM_SldEdgeUsers"

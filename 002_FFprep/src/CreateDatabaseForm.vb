@@ -139,8 +139,13 @@ Public Class CreateDatabaseForm
     ''' </summary>
     Private Sub CreateDatabase(ByVal NewDLM As DLM, ByVal Folder As String)
         Me.DisplayProgress(True, 1)
-        Dim Builder As New SqlClient.SqlConnectionStringBuilder(NewDLM.sqlConnection.ConnectionString)
+        ' The same sign-in as the DLM's connection, but on master, since the database does not
+        ' exist yet.
+        Dim Builder As New SqlClient.SqlConnectionStringBuilder
+        Builder.DataSource = NewDLM.ServerName
         Builder.InitialCatalog = "master"
+        Builder.UserID = NewDLM.LoginName
+        Builder.Password = ""
         Using conn As New SqlClient.SqlConnection(Builder.ConnectionString)
             conn.Open()
             Dim sql As String = String.Format("CREATE DATABASE [{0}] ON (NAME = N'{1}', FILENAME = N'{2}') LOG ON (NAME = N'{3}', FILENAME = N'{4}')", _

@@ -66,6 +66,11 @@ Public Class DLM
                 builder.InitialCatalog = DatabaseName
                 builder.UserID = LoginName
                 builder.Password = ""
+                ' Without the pool, a failed open (e.g. before the database is created) does not
+                ' make the next open fail with the same error; without retries, a missing
+                ' database (4060) is reported at once instead of after another try.
+                builder.Pooling = False
+                builder.ConnectRetryCount = 0
                 m_Connection = New SqlConnection(builder.ConnectionString)
             End If
             If m_Connection.State = ConnectionState.Broken Then m_Connection.Close()

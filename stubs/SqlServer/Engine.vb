@@ -62,12 +62,16 @@ Friend Class Engine
         Return cn
     End Function
 
-    ''' <summary>The database's name as the catalogue spells it, or Nothing when there is none of that name.</summary>
-    Public Shared Function FindDatabase(ByVal name As String) As String
+    ''' <summary>The database's name as the catalogue spells it (and its file), or Nothing when there is none of that name.</summary>
+    Public Shared Function FindDatabase(ByVal name As String, Optional ByRef file As String = Nothing) As String
         SyncLock Gate
-            Using cn As SqliteConnection = OpenFile(MasterFile), cmd As New SqliteCommand("SELECT name FROM sys_databases WHERE name = @n", cn)
+            Using cn As SqliteConnection = OpenFile(MasterFile), cmd As New SqliteCommand("SELECT name, filename FROM sys_databases WHERE name = @n", cn)
                 cmd.Parameters.Add(New SqliteParameter("@n", name))
-                Return TryCast(cmd.ExecuteScalar(), String)
+                Using r As SqliteDataReader = cmd.ExecuteReader()
+                    If Not r.Read() Then Return Nothing
+                    file = r.GetString(1)
+                    Return r.GetString(0)
+                End Using
             End Using
         End SyncLock
     End Function
@@ -81,8 +85,8 @@ Friend Class Engine
             Try
                 Dim statements As List(Of List(Of Tok)) = SplitStatements(Lex(sql))
                 If statements.Count = 0 Then Return results
-                Dim file As String = TryCast(New Engine(login, "master", Nothing).OnMaster(Function(m) m.Scalar("SELECT filename FROM sys_databases WHERE name = @0", db)), String)
-                If file Is Nothing Then Throw New SqlError(911, "Database '" & db & "' does not exist. Make sure that the name is entered correctly.")
+                Dim file As String = Nothing
+                If FindDatabase(db, file) Is Nothing Then Throw New SqlError(911, "Database '" & db & "' does not exist. Make sure that the name is entered correctly.")
                 e.Cn = OpenFile(file)
                 e.C = "main"
                 If Not String.Equals(db, "master", StringComparison.OrdinalIgnoreCase) Then
@@ -105,21 +109,12 @@ Friend Class Engine
         Return results
     End Function
 
-    Private Function OnMaster(ByVal work As Func(Of Engine, Object)) As Object
-        Cn = OpenFile(MasterFile) : C = "main"
-        Try
-            Return work(Me)
-        Finally
-            Cn.Dispose()
-        End Try
-    End Function
-
     ''' <summary>SQLite's message for a failed statement as the SQL Server error with the number callers test.</summary>
     Private Shared Function MapError(ByVal ex As SqliteException, ByVal drop As String) As SqlError
         Dim lines As String() = ex.Message.Split({vbCr, vbLf}, StringSplitOptions.RemoveEmptyEntries)
         Dim msg As String = lines(lines.Length - 1)
         Dim m As Match = Regex.Match(msg, "^(no such table|no such column|table|index|UNIQUE constraint failed|NOT NULL constraint failed|duplicate column name|no such function|ambiguous column name):? ""?(.+?)""?( already exists)?$")
-        Dim what As String = If(m.Success, m.Groups(2).Value, "")
+        Dim what As String = If(m.Success, m.Groups(2).Value.Trim(""""c), "")
         Select Case If(m.Success, m.Groups(1).Value, "")
             Case "no such table"
                 If drop IsNot Nothing Then Return New SqlError(3701, "Cannot drop the table '" & drop & "', because it does not exist or you do not have permission.", 11)
@@ -140,6 +135,7 @@ Friend Class Engine
         End Select
         m = Regex.Match(msg, "near ""(.*)"": syntax error")
         If m.Success Then Return New SqlError(102, "Incorrect syntax near '" & m.Groups(1).Value & "'.", 15)
+        If msg = "incomplete input" Then Return New SqlError(102, "Incorrect syntax near the end of the statement.", 15)
         If msg.Contains("NOT NULL column") Then Return New SqlError(4901, "ALTER TABLE only allows columns to be added that can contain nulls, or have a DEFAULT definition specified.")
         If msg.Contains("Insufficient parameters") Then Return New SqlError(137, "Must declare a scalar variable that the statement uses.", 15)
         Return New SqlError(50000, msg)
@@ -670,7 +666,7 @@ Friend Class Engine
             End If
         Loop While c.Accept(",")
         c.Expect(")")
-        If c.Accept("ON") Then c.TakeName()
+        c.Pos = c.Toks.Count                    ' storage options (ON [PRIMARY], TEXTIMAGE_ON ...) do not apply
         Dim tablePk As Boolean = pkCols IsNot Nothing
         If Not tablePk Then
             Dim pk As ColSpec = cols.FirstOrDefault(Function(x) x.Pk)

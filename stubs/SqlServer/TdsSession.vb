@@ -46,9 +46,11 @@ Friend Class TdsSession
                         Send(w.ToArray())
                 End Select
             Loop
-        Catch ex As IOException
-        Catch ex As SocketException
-        Catch ex As ObjectDisposedException
+        Catch ex As Exception
+            ' A client that goes away ends its session quietly; anything else is logged, and the server keeps running.
+            If Not (TypeOf ex Is IOException OrElse TypeOf ex Is SocketException OrElse TypeOf ex Is ObjectDisposedException) Then
+                Console.Error.WriteLine("session " & Spid & ": " & ex.ToString())
+            End If
         Finally
             Client.Close()
         End Try

@@ -12,7 +12,7 @@ Namespace Configuration
     ''' AsString, AsObject): one row per user and setting, with exactly one of the four value
     ''' columns filled. A user's value falls back to the value of GlobalUser, and that to
     ''' DefaultValue. Objects (string lists, permissions) are stored in AsObject as their type name
-    ''' and their data contract XML.
+    ''' followed by their data contract XML.
     ''' </summary>
     Public Class ConfigClass
         ''' <summary>The user name under which the settings for everybody are stored.</summary>
@@ -326,23 +326,28 @@ Namespace Configuration
             Return A.Equals(B)
         End Function
 
-        ''' <summary>The type's full name, a line feed, and the object's data contract XML.</summary>
+        ''' <summary>
+        ''' The type's full name followed by the object's data contract XML, all on one line (no
+        ''' line breaks, so the row survives a text export of the table).
+        ''' </summary>
         Private Shared Function Serialize(ByVal Value As Object) As String
+            Dim settings As New XmlWriterSettings()
+            settings.OmitXmlDeclaration = True
             Using writer As New StringWriter()
-                Using xml As XmlWriter = XmlWriter.Create(writer)
+                Using xml As XmlWriter = XmlWriter.Create(writer, settings)
                     Dim serializer As New DataContractSerializer(Value.GetType())
                     serializer.WriteObject(xml, Value)
                 End Using
-                Return Value.GetType().FullName & vbLf & writer.ToString()
+                Return Value.GetType().FullName & writer.ToString()
             End Using
         End Function
 
         Private Shared Function Deserialize(ByVal Text As String) As Object
-            Dim split As Integer = Text.IndexOf(vbLf)
+            Dim split As Integer = Text.IndexOf("<"c)
             Dim TypeName As String = Text.Substring(0, split)
             Dim ValueType As Type = GetType(ConfigClass).Assembly.GetType(TypeName)
             If ValueType Is Nothing Then ValueType = Type.GetType(TypeName, True)
-            Using reader As XmlReader = XmlReader.Create(New StringReader(Text.Substring(split + 1)))
+            Using reader As XmlReader = XmlReader.Create(New StringReader(Text.Substring(split)))
                 Return New DataContractSerializer(ValueType).ReadObject(reader)
             End Using
         End Function

@@ -33,9 +33,9 @@ Namespace SolidEdgeFileProperties
             data = DocumentFile.Load(Filename, True)
         End Sub
 
-        Default Public ReadOnly Property Item(Index As Object) As Properties
+        Default Public ReadOnly Property Item(Name As String) As Properties
             Get
-                Return New Properties(If(TypeOf Index Is String, data.GetSet(CStr(Index)), data.Sets(CInt(Index))))
+                Return New Properties(data.GetSet(Name))
             End Get
         End Property
     End Class

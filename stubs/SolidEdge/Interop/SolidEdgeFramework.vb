@@ -491,9 +491,9 @@ Namespace SolidEdgeFramework
             Me.data = data
         End Sub
 
-        Default Public ReadOnly Property Item(Index As Object) As Properties
+        Default Public ReadOnly Property Item(Name As String) As Properties
             Get
-                Return New Properties(If(TypeOf Index Is String, data.GetSet(CStr(Index)), data.Sets(CInt(Index) - 1)))
+                Return New Properties(data.GetSet(Name))
             End Get
         End Property
     End Class
@@ -505,12 +505,6 @@ Namespace SolidEdgeFramework
         Friend Sub New(s As PropSet)
             Me.s = s
         End Sub
-
-        Public ReadOnly Property Name As String
-            Get
-                Return s.Name
-            End Get
-        End Property
 
         Public ReadOnly Property Count As Integer
             Get
@@ -547,12 +541,6 @@ Namespace SolidEdgeFramework
         Public ReadOnly Property Name As String
             Get
                 Return p.Name
-            End Get
-        End Property
-
-        Public ReadOnly Property ID As Integer
-            Get
-                Return p.ID
             End Get
         End Property
 
