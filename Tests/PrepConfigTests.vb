@@ -16,17 +16,14 @@ Public Class PrepConfigTests
         Try
             dlm.GetRevision()
         Catch ex As SqlException
-            Console.WriteLine("T0 " & Now.ToString("ss.fff"))
             Using master As New SqlConnection("Data Source=" & dlm.ServerName & ";Initial Catalog=master;User ID=" & dlm.LoginName & ";Password=")
                 master.Open()
                 Call New SqlCommand("CREATE DATABASE " & DLM.DatabaseName, master).ExecuteNonQuery()
             End Using
-            SqlConnection.ClearAllPools() ' the pool keeps the failed open for a while
             For Each table As DLM.TableSpec In DLM.Tables
                 FFprep.CreateDatabaseForm.CreateTable(dlm.sqlConnection, table)
             Next
         End Try
-        Console.WriteLine("T1 " & Now.ToString("ss.fff"))
         Dim server As SQLDMO.SQLServer = Connect(dlm)
         For Each roleName As String In New String() {"DLM_SldEdgePruefer", "DLM_SldEdgeViewers", "DLM_SldEdgeUsers"}
             Try
@@ -36,7 +33,6 @@ Public Class PrepConfigTests
             End Try
         Next
         server.Close()
-        Console.WriteLine("T2 " & Now.ToString("ss.fff"))
         Return dlm
     End Function
 
@@ -141,7 +137,6 @@ Public Class PrepConfigTests
         Assert.Equal("anna@example.com", config.AsString(ConfigItem.ADMailAddy_51))
         Assert.Equal("Anna", config.AsString(ConfigItem.User_UserNameFull))
         Assert.Equal(watch, config.AsString(ConfigItem.UeberwachtesVerzeichnis))
-        Console.WriteLine("T1 " & Now.ToString("ss.fff"))
         Dim server As SQLDMO.SQLServer = Connect(dlm)
         Assert.True(server.Databases.Item(DLM.DatabaseName).Users.Item(user).IsMember("DLM_SldEdgeUsers"))
         server.Close()
