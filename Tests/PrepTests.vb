@@ -95,12 +95,17 @@ Public Class PrepTests
     ''' <summary>Calls a private method of a form, as the handler of the file dialog would.</summary>
     Private Shared Sub CallPrivate(ByVal f As Form, ByVal Name As String, ByVal ParamArray Args() As Object)
         Dim m As MethodInfo = f.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim p() As ParameterInfo = m.GetParameters()
+        For a As Integer = 0 To Args.Length - 1
+            If p(a).ParameterType.IsEnum Then Args(a) = [Enum].ToObject(p(a).ParameterType, Args(a))
+        Next
         m.Invoke(f, Args)
     End Sub
 
-    Private Shared Function Query(ByVal Database As String, ByVal Sql As String, ByVal ParamArray Args() As Object) As List(Of Object)
+    ''' <summary>The rows of a query, each as its columns joined with "|".</summary>
+    Private Shared Function Query(ByVal Database As String, ByVal Sql As String, ByVal ParamArray Args() As Object) As List(Of String)
         TestEnvironment.UseServer()
-        Dim rows As New List(Of Object)
+        Dim rows As New List(Of String)
         Using conn As New SqlConnection("Data Source=" & TestEnvironment.ServerName & ";Initial Catalog=" & Database & ";Pooling=false;User ID=" & Environment.UserDomainName & "\" & Environment.UserName & ";Password=")
             conn.Open()
             Dim cmd As New SqlCommand(Sql, conn)
@@ -109,7 +114,7 @@ Public Class PrepTests
             Next
             Using r As SqlDataReader = cmd.ExecuteReader()
                 While r.Read()
-                    rows.Add(r(0))
+                    rows.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(c) Convert.ToString(r(c)))))
                 End While
             End Using
         End Using
@@ -159,35 +164,31 @@ Public Class PrepTests
         File.WriteAllText(Path.Combine(folder, "Getriebe.asm"), "Link" & vbTab & part & vbLf)
         File.WriteAllText(Path.Combine(folder, "Welle.dft"), "Link" & vbTab & part & vbLf)
 
-        Using dlm As New DLMHolder()
-            Dim config As New ConfigClass()
-            config.Load(dlm.Dlm.sqlConnection, ConfigClass.GlobalUser)
-            config.AsString(ConfigItem.WatchFolder, ConfigClass.GlobalUser) = Path.GetDirectoryName(folder)
-            config.Save(dlm.Dlm.sqlConnection)
-        End Using
+        Dim dlm As New DLM
+        dlm.ServerName = TestEnvironment.ServerName
+        Dim config As New ConfigClass()
+        config.Load(dlm.sqlConnection, ConfigClass.GlobalUser)
+        ' With the separator at its end: the code splits the levels below it at "\" only.
+        config.AsString(ConfigItem.WatchFolder, ConfigClass.GlobalUser) = Path.GetDirectoryName(folder) & Path.DirectorySeparatorChar
+        config.Save(dlm.sqlConnection)
+        dlm.sqlConnection.Close()
         Return folder
     End Function
 
-    Private NotInheritable Class DLMHolder
-        Implements IDisposable
-        Public ReadOnly Dlm As New DLM With {.ServerName = TestEnvironment.ServerName}
-        Public Sub Dispose() Implements IDisposable.Dispose
-            Dlm.sqlConnection.Close()
-        End Sub
-    End Class
-
-    ''' <summary>The add wizard's steps for every document in Folder; Check sees the result page.</summary>
+    ''' <summary>The add wizard's steps for every document in Folder; the result page must count Count added.</summary>
     Private Shared Function AddDocumentsSteps(ByVal Folder As String, ByVal Count As Integer) As Func(Of Form, Boolean)()
         Return {MainShows("Entfernen", "ButtonAddToDB"),
                 [On](Of AddToDBForm)(Function(w)
+                                         ' What MI_SelectFolder_Click does with the folder dialog's choice.
                                          CallPrivate(w, "AddFolderToSelection", Folder, False, Nothing, 0)
+                                         CallPrivate(w, "SelectedFilesChanged", True)
                                          Find(Of Button)(w, "ButtonNext").PerformClick()
                                          Return True
                                      End Function),
                 Finish(Of AddToDBForm)(Sub(w) Assert.Equal(Count.ToString(), Find(Of Label)(w, "LabelSuccessFiles").Text))}
     End Function
 
-    Private Shared Function Documents(ByVal Folder As String) As List(Of Object)
+    Private Shared Function Documents(ByVal Folder As String) As List(Of String)
         Return Query(DLM.DatabaseName, "SELECT Dateiname FROM DLM_SldEdgeDoks WHERE filename LIKE @p0 ORDER BY Dateiname", Folder & "%")
     End Function
 
@@ -220,11 +221,11 @@ Public Class PrepTests
         If DatabaseExists() Then Query("master", "DROP DATABASE [" & DLM.DatabaseName & "]")
         RunFFprep(CreateDatabaseSteps().Concat({MainShows("Entfernen", Close:=True)}).ToArray())
 
-        Dim tables As List(Of Object) = Query(DLM.DatabaseName, "SELECT name FROM sys.tables")
+        Dim tables As List(Of String) = Query(DLM.DatabaseName, "SELECT name FROM sys.tables")
         For Each table As DLM.TableSpec In DLM.Tables
             Assert.Contains(table.Name, tables)
         Next
-        Dim roles As List(Of Object) = Query(DLM.DatabaseName, "SELECT name FROM sys.database_principals WHERE type = 'R'")
+        Dim roles As List(Of String) = Query(DLM.DatabaseName, "SELECT name FROM sys.database_principals WHERE type = 'R'")
         Assert.Contains("DLM_SldEdgePruefer", roles)
         Assert.Contains("DLM_SldEdgeViewers", roles)
         Assert.Contains("DLM_SldEdgeUsers", roles)
@@ -254,8 +255,8 @@ Public Class PrepTests
         Dim part As String = Path.Combine(folder, "Welle.par")
         RunFFprep(AddDocumentsSteps(folder, 3).Concat({MainShows("Entfernen", Close:=True)}).ToArray())
 
-        Assert.Equal({"Getriebe.asm", "Welle.dft", "Welle.par"}, Documents(folder).Cast(Of String)())
-        Assert.Equal("A-100|Welle|01|Proj", Query(DLM.DatabaseName, "SELECT ArtikelNr + '|' + DokuBez + '|' + RevBez + '|' + EbeneA FROM DLM_SldEdgeDoks WHERE filename = @p0", part).Single())
+        Assert.Equal({"Getriebe.asm", "Welle.dft", "Welle.par"}, Documents(folder))
+        Assert.Equal("A-100|Welle|01|Proj", Query(DLM.DatabaseName, "SELECT ArtikelNr, DokuBez, RevBez, EbeneA FROM DLM_SldEdgeDoks WHERE filename = @p0", part).Single())
         Assert.Equal("DIN 17100", Query(DLM.DatabaseName, "SELECT b.Wert FROM DLM_SldEdgeDoksBenutzDef b, DLM_SldEdgeDoks d WHERE b.DokID = d.DokID AND d.filename = @p0 AND b.Name = 'WerkstoffNorm'", part).Single())
         Assert.Equal(part, Query(DLM.DatabaseName, "SELECT v.Partfilename FROM DLM_VerbAssembPart v, DLM_SldEdgeDoks d WHERE v.AssembDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Getriebe.asm")).Single())
         Assert.Equal(part, Query(DLM.DatabaseName, "SELECT v.Modellfilename FROM DLM_VerbDraftModell v, DLM_SldEdgeDoks d WHERE v.DraftDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Welle.dft")).Single())
@@ -265,13 +266,12 @@ Public Class PrepTests
     Public Sub RemoveDocuments_Purify_RemovesOnlyDeletedFiles()
         EnsureDatabase()
         Dim folder As String = MakeDocuments()
-        File.Delete(Path.Combine(folder, "Welle.dft"))
-        RunFFprep(AddDocumentsSteps(folder, 2).Concat(
+        RunFFprep(AddDocumentsSteps(folder, 3).Concat(
                   RemoveDocumentsSteps(Sub(w)
-                                           File.Delete(Path.Combine(folder, "Welle.par"))
+                                           File.Delete(Path.Combine(folder, "Welle.dft"))
                                            Find(Of RadioButton)(w, "rbPurifyDB").Checked = True
                                        End Sub)).ToArray())
-        Assert.Equal({"Getriebe.asm"}, Documents(folder).Cast(Of String)())
+        Assert.Equal({"Getriebe.asm", "Welle.par"}, Documents(folder))
     End Sub
 
     <Fact>
@@ -294,7 +294,7 @@ Public Class PrepTests
                                            CallPrivate(w, "SelectedFilesChanged", True)
                                            Find(Of RadioButton)(w, "rbSelectedFiles").Checked = True
                                        End Sub)).ToArray())
-        Assert.Equal({"Getriebe.asm", "Welle.par"}, Documents(folder).Cast(Of String)())
+        Assert.Equal({"Getriebe.asm", "Welle.par"}, Documents(folder))
     End Sub
 
 End Class

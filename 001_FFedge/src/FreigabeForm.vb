@@ -1,3 +1,5 @@
+Imports FastFinderCommons.Configuration
+
 ''' <summary>
 ''' Dialog of the release command: the user picks the document status. Status is read before the
 ''' dialog to preselect the current status and read after OK for the choice; both use the values of
@@ -20,14 +22,11 @@ Friend Class FreigabeForm
 
     Public Sub New()
         InitializeComponent()
-        With ListBoxStatus.Items
-            .Add(New StatusItem("Verfügbar", SolidEdgeFramework.DocumentStatus.igStatusAvailable))
-            .Add(New StatusItem("In Arbeit", SolidEdgeFramework.DocumentStatus.igStatusInWork))
-            .Add(New StatusItem("In Prüfung", SolidEdgeFramework.DocumentStatus.igStatusInReview))
-            .Add(New StatusItem("Freigegeben", SolidEdgeFramework.DocumentStatus.igStatusReleased))
-            .Add(New StatusItem("Baseline", SolidEdgeFramework.DocumentStatus.igStatusBaselined))
-            .Add(New StatusItem("Veraltet", SolidEdgeFramework.DocumentStatus.igStatusObsolete))
-        End With
+        ' Each status of the document is offered under the text the settings give the same
+        ' number, as the status is shown elsewhere.
+        For Each Value As SolidEdgeFramework.DocumentStatus In [Enum].GetValues(GetType(SolidEdgeFramework.DocumentStatus))
+            ListBoxStatus.Items.Add(New StatusItem(Data.Config.AsString(CType(ConfigItem.Status0Text + CInt(Value), ConfigItem)), Value))
+        Next
     End Sub
 
     ''' <summary>
