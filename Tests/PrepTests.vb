@@ -281,6 +281,9 @@ Public Class PrepTests
         RunFFprep(AddDocumentsSteps(folder, 3).Concat(
                   RemoveDocumentsSteps(Sub(w) Find(Of RadioButton)(w, "rbCleanDB").Checked = True)).ToArray())
         Assert.Empty(Query(DLM.DatabaseName, "SELECT Filename FROM DLM_SldEdgeDoks"))
+        ' A document's custom properties and links go with its row.
+        Assert.Empty(Query(DLM.DatabaseName, "SELECT DokID FROM DLM_SldEdgeDoksBenutzDef"))
+        Assert.Empty(Query(DLM.DatabaseName, "SELECT AssembDokId FROM DLM_VerbAssembPart"))
     End Sub
 
     <Fact>

@@ -68,7 +68,8 @@ Partial Public Class DLM
         ", PRIMARY KEY (DokID)")
 
     ''' <summary>
-    ''' Every table. The link and open-document tables have keys so that a repeated row fails with
+    ''' Every table. The rows that belong to a document go with its DLM_SldEdgeDoks row (ON DELETE CASCADE), since
+    ''' its writers delete only that row. The link and open-document tables have keys so that a repeated row fails with
     ''' error 2627, which their writers skip; their file name key columns take 440 characters,
     ''' which holds any Windows path and keeps the key within SQL Server's 900 bytes.
     ''' </summary>
@@ -76,15 +77,16 @@ Partial Public Class DLM
         New TableSpec("DLM_DBStatus", FieldList("Version", "NVARCHAR(15)", "Zustand", "NVARCHAR(15)", "EintragDB", "DATETIME")),
         SldEdgeDoksSpec,
         New TableSpec("DLM_SldEdgeDoksBenutzDef", FieldList("DokID", "UNIQUEIDENTIFIER NOT NULL", "DokTyp", "NVARCHAR(15)",
-            "Name", "NVARCHAR(123)", "Wert", "NVARCHAR(2047)", "Typ", "NVARCHAR(63)")),
+            "Name", "NVARCHAR(123)", "Wert", "NVARCHAR(2047)", "Typ", "NVARCHAR(63)"),
+            ", FOREIGN KEY (DokID) REFERENCES DLM_SldEdgeDoks (DokID) ON DELETE CASCADE"),
         New TableSpec("DLM_SldEdgeDoksPreview", FieldList("DokID", "UNIQUEIDENTIFIER NOT NULL", "Filename", "NVARCHAR(2047)",
-            "Preview", "IMAGE", "StandPreview", "NVARCHAR(15)", "EintragDB", "DATETIME"), ", PRIMARY KEY (DokID)"),
+            "Preview", "IMAGE", "StandPreview", "NVARCHAR(15)", "EintragDB", "DATETIME"), ", PRIMARY KEY (DokID), FOREIGN KEY (DokID) REFERENCES DLM_SldEdgeDoks (DokID) ON DELETE CASCADE"),
         New TableSpec("DLM_VerbAssembPart", FieldList("AssembDokId", "UNIQUEIDENTIFIER NOT NULL", "AssembDateiname", "NVARCHAR(255)",
             "Assembfilename", "NVARCHAR(2047)", "PartDateiname", "NVARCHAR(255)", "Partfilename", "NVARCHAR(440) NOT NULL"),
-            ", PRIMARY KEY (AssembDokId, Partfilename)"),
+            ", PRIMARY KEY (AssembDokId, Partfilename), FOREIGN KEY (AssembDokId) REFERENCES DLM_SldEdgeDoks (DokID) ON DELETE CASCADE"),
         New TableSpec("DLM_VerbDraftModell", FieldList("DraftDokId", "UNIQUEIDENTIFIER NOT NULL", "DraftDateiname", "NVARCHAR(255)",
             "Draftfilename", "NVARCHAR(2047)", "ModellDateiname", "NVARCHAR(255)", "Modellfilename", "NVARCHAR(440) NOT NULL"),
-            ", PRIMARY KEY (DraftDokId, Modellfilename)"),
+            ", PRIMARY KEY (DraftDokId, Modellfilename), FOREIGN KEY (DraftDokId) REFERENCES DLM_SldEdgeDoks (DokID) ON DELETE CASCADE"),
         New TableSpec("DLM_OpenDoks", FieldList("Dateiname", "NVARCHAR(255)", "Filename", "NVARCHAR(440) NOT NULL",
             "Rechner", "NVARCHAR(63) NOT NULL", "Anwender", "NVARCHAR(123)", "EintragDB", "DATETIME"),
             ", PRIMARY KEY (Filename, Rechner)"),

@@ -59,6 +59,10 @@ Friend Class Engine
     Private Shared Function OpenFile(ByVal file As String) As SqliteConnection
         Dim cn As New SqliteConnection("Data Source=" & file)
         cn.Open()
+        ' SQL Server enforces foreign keys (and their ON DELETE CASCADE) always; SQLite only when asked.
+        Using cmd As New SqliteCommand("PRAGMA foreign_keys = ON", cn)
+            cmd.ExecuteNonQuery()
+        End Using
         Return cn
     End Function
 
