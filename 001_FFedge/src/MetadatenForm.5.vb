@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports FastFinderCommons.FilterTypes
 Imports FastFinderCommons.GARRIVAN
-Imports FastFinderCommons.DLM
 
 Partial Friend Class MetadatenForm
     Inherits System.Windows.Forms.Form
