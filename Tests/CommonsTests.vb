@@ -7,25 +7,6 @@ Imports FastFinderCommons.Configuration
 ''' </summary>
 Public Class CommonsTests
 
-    ''' <summary>A DLM on the test server; the database is created as FFprep creates it when missing.</summary>
-    Private Shared Function OpenDLM() As DLM
-        TestEnvironment.UseServer()
-        Dim dlm As New DLM
-        dlm.ServerName = ConfigClass.ReadServername()
-        Try
-            dlm.GetRevision()
-        Catch ex As SqlException
-            Using master As New SqlConnection("Data Source=" & dlm.ServerName & ";Initial Catalog=master;User ID=" & dlm.LoginName & ";Password=")
-                master.Open()
-                Call New SqlCommand("CREATE DATABASE " & DLM.DatabaseName, master).ExecuteNonQuery()
-            End Using
-            For Each table As DLM.TableSpec In DLM.Tables
-                FFprep.CreateDatabaseForm.CreateTable(dlm.sqlConnection, table)
-            Next
-        End Try
-        Return dlm
-    End Function
-
     <Fact>
     Public Sub SavedValuesOfUserAndGlobalUserLoadAgain()
         Dim dlm As DLM = OpenDLM()

@@ -1,5 +1,7 @@
 Imports System.IO
 Imports System.Reflection
+Imports System.Runtime.InteropServices
+Imports Microsoft.Win32
 Imports FastFinderCommons
 Imports FastFinderCommons.Configuration
 Imports SolidEdgeHost
@@ -12,25 +14,12 @@ Imports SolidEdgeHost
 ''' </summary>
 Public Class EdgeTests
 
-    Private Shared ReadOnly Login As String = Environment.UserDomainName & "\" & Environment.UserName
     ''' <summary>Prepared once: the add-in reads its settings and categories only at its first connection.</summary>
     Private Shared ReadOnly Folder As String = Prepare()
 
     Private Shared Function Prepare() As String
-        TestEnvironment.UseServer()
-        Dim dlm As New DLM With {.ServerName = TestEnvironment.ServerName}
-        Try
-            dlm.GetRevision()
-        Catch ex As SqlException
-            If Query("master", "SELECT name FROM sys.databases").Contains(DLM.DatabaseName) = False Then Query("master", "CREATE DATABASE " & DLM.DatabaseName)
-            SqlConnection.ClearAllPools()
-            dlm = New DLM With {.ServerName = TestEnvironment.ServerName}
-            For Each table As DLM.TableSpec In DLM.Tables
-                FFprep.CreateDatabaseForm.CreateTable(dlm.sqlConnection, table)
-            Next
-        End Try
-        Dim dir As String = Path.Combine(Path.GetTempPath(), "ffedge-" & Guid.NewGuid().ToString("N").Substring(0, 8))
-        Directory.CreateDirectory(dir)
+        Dim dlm As DLM = OpenDLM()
+        Dim dir As String = NewFolder("ffedge-")
         File.WriteAllText(Path.Combine(dir, "Vorlage.par"), "")
         Dim config As New ConfigClass()
         config.Load(dlm.sqlConnection, Login)
@@ -39,34 +28,17 @@ Public Class EdgeTests
         config.AsBoolean(ConfigItem.Data_IsShowReviewLayer_Drawing_ON_OFF, Login) = True
         config.AsString(ConfigItem.EMail, Split(Login, "\")(0) & "\pruefer") = "pruefer@example.com"
         config.Save(dlm)
-        If Query(DLM.DatabaseName, "SELECT Bezeichnung FROM DLM_Kategorien_Bauteile WHERE Kategorie_A = 901").Count = 0 Then
-            Query(DLM.DatabaseName, "INSERT INTO DLM_Kategorien_Bauteile (Kategorie_A, Kategorie_B, Kategorie_C, Kategorie_D, Kategorie_E, Bezeichnung) VALUES (901, -1, -1, -1, -1, 'Wellen')")
+        If Query("SELECT Bezeichnung FROM DLM_Kategorien_Bauteile WHERE Kategorie_A = 901").Count = 0 Then
+            Query("INSERT INTO DLM_Kategorien_Bauteile (Kategorie_A, Kategorie_B, Kategorie_C, Kategorie_D, Kategorie_E, Bezeichnung) VALUES (901, -1, -1, -1, -1, 'Wellen')")
         End If
-        If Query(DLM.DatabaseName, "SELECT Name FROM DLM_Schriftkopf WHERE Name = 'Import'").Count = 0 Then
-            Query(DLM.DatabaseName, "INSERT INTO DLM_Schriftkopf (Name, Bezeichnung, Ja_Nein) VALUES ('Import', 'Titel', 1)")
+        If Query("SELECT Name FROM DLM_Schriftkopf WHERE Name = 'Import'").Count = 0 Then
+            Query("INSERT INTO DLM_Schriftkopf (Name, Bezeichnung, Ja_Nein) VALUES ('Import', 'Titel', 1)")
         End If
         Return dir
     End Function
 
-    Private Shared Function Query(ByVal Database As String, ByVal Sql As String, ByVal ParamArray Args() As Object) As List(Of String)
-        Dim rows As New List(Of String)
-        Using conn As New SqlConnection("Data Source=" & TestEnvironment.ServerName & ";Initial Catalog=" & Database & ";Pooling=false;User ID=" & Login & ";Password=")
-            conn.Open()
-            Dim cmd As New SqlCommand(Sql, conn)
-            For a As Integer = 0 To Args.Length - 1
-                cmd.Parameters.AddWithValue("@p" & a, Args(a))
-            Next
-            Using r As SqlDataReader = cmd.ExecuteReader()
-                While r.Read()
-                    rows.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(c) Convert.ToString(r(c)))))
-                End While
-            End Using
-        End Using
-        Return rows
-    End Function
-
     Private Shared Function Row(ByVal Columns As String, ByVal Filename As String) As String
-        Return Query(DLM.DatabaseName, "SELECT " & Columns & " FROM DLM_SldEdgeDoks WHERE filename = @p0", Filename).Single()
+        Return Query("SELECT " & Columns & " FROM DLM_SldEdgeDoks WHERE filename = @p0", Filename).Single()
     End Function
 
     ''' <summary>A document file in the folder; each line's fields are given separated by "|".</summary>
@@ -84,52 +56,15 @@ Public Class EdgeTests
         Return String.Join(vbTab, Fields)
     End Function
 
-    ''' <summary>
-    ''' Connects the add-in, opens Document and runs Work, then saves and closes every document.
-    ''' Each step is offered the window on top, on the add-in's message loop, until it takes it
-    ''' (returns True); a window no step takes within 10 s, or a step that throws, is closed and
-    ''' fails the test.
-    ''' </summary>
+    ''' <summary>Connects the add-in, opens Document and runs Work, then saves and closes every document; Steps as in Drive.</summary>
     Private Shared Sub Run(ByVal Document As String, ByVal Work As Action(Of Host), ByVal ParamArray Steps() As Func(Of Form, Boolean))
-        Dim i As Integer = 0, waited As Integer = 0, busy As Boolean = False, problem As String = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                Dim top As Form = Application.OpenForms.Cast(Of Form)().LastOrDefault(Function(f) f.Visible AndAlso f.Modal)
-                If busy OrElse top Is Nothing Then Return
-                waited += 1
-                If waited > 100 OrElse i >= Steps.Length Then
-                    problem = If(problem, "Kein Schritt für das Fenster " & top.Text)
-                    waited = 0
-                    top.Close()
-                    Return
-                End If
-                busy = True
-                top.BeginInvoke(Sub()
-                                    busy = False
-                                    ' Counted first: a step that opens a dialog returns only after the dialog's steps.
-                                    Dim k As Integer = i
-                                    i += 1
-                                    Try
-                                        If Steps(k)(top) Then waited = 0 Else i = k
-                                    Catch ex As Exception
-                                        problem = If(problem, ex.ToString())
-                                        top.Close()
-                                    End Try
-                                End Sub)
-            End Sub
-        timer.Start()
-        Try
-            Dim h As New Host
-            h.Connect()
-            h.OpenDocument(Document)
-            Work(h)
-            h.SaveAndCloseAll()
-        Finally
-            timer.Dispose()
-        End Try
-        Assert.Null(problem)
-        Assert.Equal(Steps.Length, i)
+        Drive(Sub()
+                  Dim h As New Host
+                  h.Connect()
+                  h.OpenDocument(Document)
+                  Work(h)
+                  h.SaveAndCloseAll()
+              End Sub, Steps)
     End Sub
 
     Private Shared Function Command(ByVal Id As Integer) As Action(Of Host)
@@ -141,18 +76,13 @@ Public Class EdgeTests
         Return Function(top) top.GetType().Name = TypeName AndAlso Action(top)
     End Function
 
-    Private Shared Function Find(Of T As Control)(ByVal Parent As Control, ByVal Name As String) As T
-        Return CType(Parent.Controls.Find(Name, True)(0), T)
-    End Function
-
     ''' <summary>Fills text fields ("Name=Value") of the window TypeName and clicks Button.</summary>
-    Private Shared Function Answer(ByVal TypeName As String, ByVal Button As String, ByVal ParamArray Fields() As String) As Func(Of Form, Boolean)
+    Private Shared Function Fill(ByVal TypeName As String, ByVal Button As String, ByVal ParamArray Fields() As String) As Func(Of Form, Boolean)
         Return [On](TypeName, Function(f)
                                   For Each field As String In Fields
                                       Find(Of Control)(f, field.Split("="c)(0)).Text = field.Substring(field.IndexOf("="c) + 1)
                                   Next
-                                  Find(Of Button)(f, Button).PerformClick()
-                                  Return True
+                                  Return Click(f, Button)
                               End Function)
     End Function
 
@@ -161,19 +91,14 @@ Public Class EdgeTests
         Return Function(box)
                    If box.Text <> Caption Then Return False
                    If Check IsNot Nothing Then Check(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
-                   box.DialogResult = DialogResult.OK
-                   Return True
+                   Return Answer(box, "OK")
                End Function
-    End Function
-
-    Private Shared Function CallPrivate(ByVal o As Object, ByVal Name As String, ByVal ParamArray Args() As Object) As Object
-        Return o.GetType().GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, Args)
     End Function
 
     <Fact>
     Public Sub Command0_Metadaten_WritesTheFieldsIntoTheDocument()
         Dim part As String = NewDocument("m" & Id() & ".par")
-        Run(part, Command(0), Answer("MetadatenForm", "ButtonOK", "DokuBez=M-1", "Titel=Welle", "Schlüsselwörter=Stahl; Guss"))
+        Run(part, Command(0), Fill("MetadatenForm", "ButtonOK", "DokuBez=M-1", "Titel=Welle", "Schlüsselwörter=Stahl; Guss"))
         Dim text As String = File.ReadAllText(part)
         Assert.Contains(Line("Document Number", "M-1"), text)
         Assert.Contains(Line("Title", "Welle"), text)
@@ -195,8 +120,7 @@ Public Class EdgeTests
                                              values(column) = "Importiert"
                                          Next
                                          CallPrivate(f, "SetFields", doc, values, names)
-                                         Find(Of Button)(f, "Abbruch").PerformClick()
-                                         Return True
+                                         Return Click(f, "Abbruch")
                                      End Function))
         Assert.Contains(Line("Title", "Importiert"), File.ReadAllText(part))
     End Sub
@@ -208,8 +132,7 @@ Public Class EdgeTests
             [On]("KategorisierungForm", Function(f)
                                             Dim tree As TreeView = Find(Of TreeView)(f, "trvKat")
                                             tree.SelectedNode = tree.Nodes.Cast(Of TreeNode)().First(Function(n) n.Text = "Wellen")
-                                            Find(Of Button)(f, "ButtonOK").PerformClick()
-                                            Return True
+                                            Return Click(f, "ButtonOK")
                                         End Function))
         Dim text As String = File.ReadAllText(part)
         Assert.Contains(Line("Hauptmerkmal C", "Wellen"), text)
@@ -221,10 +144,10 @@ Public Class EdgeTests
         Dim n As String = Id()
         Dim draft As String = NewDocument("s" & n & ".dft", "Set|SummaryInformation", "Property|7|30|Template|V" & n & ".dft",
                                           "Set|ProjectInformation", "Property|2|30|Document Number|S-" & n)
-        Query(DLM.DatabaseName, "INSERT INTO DLM_Blattformat (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle) VALUES (@p0, 'A4-Sheet', 10, 0, @p1)", "V" & n & ".dft", "SK" & n)
-        Query(DLM.DatabaseName, "INSERT INTO DLM_Schriftkopf (Name, ID_Nr, Bezeichnung, Ja_Nein, UrsprungX, UrsprungY, Breite, Hoehe, MaxZeichen, L_Z_R, Schriftart, Schriftgrad, Fett, Kursiv, Unterstrichen, Farbe) " &
+        Query("INSERT INTO DLM_Blattformat (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle) VALUES (@p0, 'A4-Sheet', 10, 0, @p1)", "V" & n & ".dft", "SK" & n)
+        Query("INSERT INTO DLM_Schriftkopf (Name, ID_Nr, Bezeichnung, Ja_Nein, UrsprungX, UrsprungY, Breite, Hoehe, MaxZeichen, L_Z_R, Schriftart, Schriftgrad, Fett, Kursiv, Unterstrichen, Farbe) " &
               "VALUES (@p0, '', 'DokuBez', 1, 20, 30, 50, 5, 30, 'L', 'Arial', 3.5, 0, 0, 0, 0)", "SK" & n)
-        Run(draft, Command(3), Answer("SchriftkopfForm", "ButtonOK"))
+        Run(draft, Command(3), Fill("SchriftkopfForm", "ButtonOK"))
         Assert.Contains(vbTab & "S-" & n & vbTab & "Arial", File.ReadAllText(draft))
     End Sub
 
@@ -239,7 +162,7 @@ Public Class EdgeTests
     Public Sub Command5_Kopie_SavesACopyWithoutNumberAndRevision()
         Dim n As String = Id()
         Dim part As String = NewDocument("c" & n & ".par", "Set|ProjectInformation", "Property|2|30|Document Number|C-1", "Property|3|30|Revision|3")
-        Run(part, Command(5), Answer("CopyFilenameForm", "ButtonOK", "TextBoxFilename=copy" & n & ".par"))
+        Run(part, Command(5), Fill("CopyFilenameForm", "ButtonOK", "TextBoxFilename=copy" & n & ".par"))
         Dim copy As String = Path.Combine(Folder, "copy" & n & ".par")
         Assert.Contains(Line("Revision", "0"), File.ReadAllText(copy))
         Assert.Equal("|0", Row("DokuBez, RevBez", copy))
@@ -249,7 +172,7 @@ Public Class EdgeTests
     Public Sub Command6_Revision_SavesTheNewRevision()
         Dim n As String = Id()
         Dim part As String = NewDocument("r" & n & ".par", "Set|ProjectInformation", "Property|2|30|Document Number|R-" & n, "Property|3|30|Revision|1")
-        Run(part, Command(6), Answer("NewRevisionForm", "ButtonOK", "tbRevision=2", "TextBoxRevText=Bohrung", "TextBoxFilename=r" & n & "-2.par"))
+        Run(part, Command(6), Fill("NewRevisionForm", "ButtonOK", "tbRevision=2", "TextBoxRevText=Bohrung", "TextBoxFilename=r" & n & "-2.par"))
         Dim revision As String = Path.Combine(Folder, "r" & n & "-2.par")
         Assert.Contains(Line("DLM_Revision_Text", "Bohrung"), File.ReadAllText(revision))
         Assert.Equal("R-" & n & "|2|Bohrung", Row("DokuBez, RevBez, Revision_Text", revision))
@@ -259,11 +182,10 @@ Public Class EdgeTests
     Public Sub Command7_Pruefung_PutsTheDocumentInReviewAndOffersTheMail()
         Dim part As String = NewDocument("p" & Id() & ".par")
         Run(part, Command(7),
-            Answer("PrueferForm", "ButtonOK", "ComboBoxPruefer=pruefer"),
+            Fill("PrueferForm", "ButtonOK", "ComboBoxPruefer=pruefer"),
             [On]("E_Mail", Function(f)
                                Assert.Equal("pruefer (pruefer@example.com)", Find(Of TextBox)(f, "TBAn").Text)
-                               Find(Of Button)(f, "Abbruch").PerformClick()
-                               Return True
+                               Return Click(f, "Abbruch")
                            End Function))
         Dim text As String = File.ReadAllText(part)
         Assert.Contains(Line("Property", "7", "3", "Status", "2"), text)
@@ -276,8 +198,7 @@ Public Class EdgeTests
         Run(part, Command(8),
             [On]("FreigabeForm", Function(f)
                                      Find(Of ListBox)(f, "ListBoxStatus").SelectedIndex = SolidEdgeFramework.DocumentStatus.igStatusReleased
-                                     Find(Of Button)(f, "ButtonOK").PerformClick()
-                                     Return True
+                                     Return Click(f, "ButtonOK")
                                  End Function))
         Assert.Contains(Line("DLM_Status", "3"), File.ReadAllText(part))
         Assert.Equal("3", Row("Status", part))
@@ -291,15 +212,14 @@ Public Class EdgeTests
         Dim old As String = NewDocument("t" & n & "-1.par", "Set|ProjectInformation", "Property|2|30|Document Number|T-" & n, "Property|3|30|Revision|1")
         Dim newer As String = NewDocument("t" & n & "-2.par", "Set|ProjectInformation", "Property|2|30|Document Number|T-" & n, "Property|3|30|Revision|2")
         For Each revision In {old, newer}
-            Query(DLM.DatabaseName, "INSERT INTO DLM_SldEdgeDoks (DokID, DokuBez, RevBez, Typ, filename) VALUES (@p0, @p1, @p2, '.par', @p3)",
+            Query("INSERT INTO DLM_SldEdgeDoks (DokID, DokuBez, RevBez, Typ, filename) VALUES (@p0, @p1, @p2, '.par', @p3)",
                   Guid.NewGuid(), "T-" & n, If(revision = old, "1", "2"), revision)
         Next
         Dim assembly As String = NewDocument("a" & n & ".asm", "Link|" & old)
         Run(assembly, Command(9),
             [On]("SelRevisionsForm", Function(f)
                                          Find(Of ComboBox)(f, "ComboBox1").SelectedIndex = 1
-                                         Find(Of Button)(f, "Button1").PerformClick()
-                                         Return True
+                                         Return Click(f, "Button1")
                                      End Function))
         Assert.Contains(Line("Link", newer), File.ReadAllText(assembly))
     End Sub
@@ -321,7 +241,7 @@ Public Class EdgeTests
     <Fact>
     Public Sub DocumentEvents_OpenSaveCloseQuit_KeepDatabaseAndStamps()
         Dim part As String = NewDocument("e" & Id() & ".par")
-        Dim openRows = Function() Query(DLM.DatabaseName, "SELECT Anwender FROM DLM_OpenDoks WHERE Filename = @p0", part).Count
+        Dim openRows = Function() Query("SELECT Anwender FROM DLM_OpenDoks WHERE Filename = @p0", part).Count
         Run(part, Sub(h)
                       Assert.Equal(1, openRows())
                       Dim doc = CType(h.Application.ActiveDocument, SolidEdgeFramework.SolidEdgeDocument)
@@ -352,9 +272,47 @@ Public Class EdgeTests
         Dim filename As String = Nothing, title As String = Nothing, template As String = Nothing
         Run(NewDocument("g" & n & ".asm"),
             Sub(h) Assert.Equal(0, CType(h.Application.FileUIEvents, SolidEdgeFramework.FileUIEvents).CreateInPlacePartUI(filename, title, template)),
-            Answer("CreateInPlacePartForm", "ButtonOK", "TextBoxFilename=vor" & n & ".par"))
+            Fill("CreateInPlacePartForm", "ButtonOK", "TextBoxFilename=vor" & n & ".par"))
         Assert.Equal(Path.Combine(Folder, "vor" & n & ".par"), filename)
         Assert.Equal(Path.Combine(Folder, "Vorlage.par"), template)
+    End Sub
+
+    <Fact>
+    Public Sub E20_Disconnection_SavesTheConfiguration()
+        Dim fromDraft As Boolean
+        Run(NewDocument("x" & Id() & ".dft"),
+            Sub(h)
+                Command(3)(h)
+                h.SaveAndCloseAll()
+                h.Quit()
+            End Sub,
+            [On]("SchriftkopfForm", Function(f)
+                                        Dim box As CheckBox = Find(Of CheckBox)(f, "ChBFromDraft")
+                                        box.Checked = Not box.Checked
+                                        fromDraft = box.Checked
+                                        Return Click(f, "ButtonCancel")
+                                    End Function),
+            Message("Fehler beim Schliessen der Anwendung"))
+        Assert.Equal(fromDraft.ToString(), Query("SELECT AsBoolean FROM DLM_Ini2 WHERE Benutzer = @p0 AND Name = 'Fe_Schriftkopf_FromDraft'", Login).Single())
+    End Sub
+
+    <Fact>
+    Public Sub E21_RegisterFunction_WritesTheKey_UnregisterFunctionDeletesIt()
+        Run(NewDocument("y" & Id() & ".par"),
+            Sub(h)
+                ' As regasm does: the add-in's method marked with the attribute, given the add-in's Type.
+                Dim t As Type = h.AddInObject.GetType()
+                Dim regasm = Sub(attribute As Type) t.GetMethods().Single(Function(m) m.IsDefined(attribute, False)).Invoke(Nothing, {t})
+                Dim key As String = "CLSID\{" & t.GUID.ToString() & "}"
+                regasm(GetType(ComRegisterFunctionAttribute))
+                Assert.Equal("FastFinder", Registry.ClassesRoot.OpenSubKey(key).GetValue("409"))
+                ' The add-in leaves its Summary key open; Mono writes such a key out only when flushed.
+                Dim summary As RegistryKey = Registry.ClassesRoot.OpenSubKey(key & "\Summary\")
+                Assert.Equal("Verwaltung von Solid Edge Dokumenten", summary.GetValue("409"))
+                summary.Flush()
+                regasm(GetType(ComUnregisterFunctionAttribute))
+                Assert.Null(Registry.ClassesRoot.OpenSubKey(key))
+            End Sub)
     End Sub
 
 End Class

@@ -8,98 +8,11 @@ Imports FastFinderCommons.Configuration
 ''' </summary>
 Public Class PrepConfigTests
 
-    ''' <summary>A DLM on the test server with the database and the three FastFinder roles.</summary>
-    Private Shared Function OpenDLM() As DLM
-        TestEnvironment.UseServer()
-        Dim dlm As New DLM
-        dlm.ServerName = ConfigClass.ReadServername()
-        Try
-            dlm.GetRevision()
-        Catch ex As SqlException
-            Using master As New SqlConnection("Data Source=" & dlm.ServerName & ";Initial Catalog=master;User ID=" & dlm.LoginName & ";Password=")
-                master.Open()
-                Call New SqlCommand("CREATE DATABASE " & DLM.DatabaseName, master).ExecuteNonQuery()
-            End Using
-            For Each table As DLM.TableSpec In DLM.Tables
-                FFprep.CreateDatabaseForm.CreateTable(dlm.sqlConnection, table)
-            Next
-        End Try
-        Dim server As SQLDMO.SQLServer = Connect(dlm)
-        For Each roleName As String In New String() {"DLM_SldEdgePruefer", "DLM_SldEdgeViewers", "DLM_SldEdgeUsers"}
-            Try
-                server.Databases.Item(DLM.DatabaseName).DatabaseRoles.Add(New SQLDMO.DatabaseRole With {.Name = roleName})
-            Catch ex As Exception
-                ' the role exists already
-            End Try
-        Next
-        server.Close()
-        Return dlm
-    End Function
-
     Private Shared Function Connect(ByVal dlm As DLM) As SQLDMO.SQLServer
         Dim server As New SQLDMO.SQLServer
         server.LoginSecure = True
         server.Connect(dlm.ServerName)
         Return server
-    End Function
-
-    ''' <summary>
-    ''' Runs Start and, while it shows its modal dialogs, offers each next step the dialog on top
-    ''' until the step takes it (returns True). A dialog no step takes within 10 s is closed and
-    ''' fails the test, so nothing hangs.
-    ''' </summary>
-    Private Shared Sub Drive(ByVal Start As Action, ByVal ParamArray Steps() As Func(Of Form, Boolean))
-        Dim i As Integer = 0, idle As Integer = 0, queued As Boolean = False
-        Dim problem As String = Nothing
-        Dim timer As New Timer With {.Interval = 100}
-        AddHandler timer.Tick,
-            Sub()
-                If queued OrElse Application.OpenForms.Count = 0 Then Return
-                Dim top As Form = Application.OpenForms(Application.OpenForms.Count - 1)
-                If Not top.Visible Then Return
-                idle += 1
-                If idle > 100 Then
-                    problem = If(problem, "Unerwarteter Dialog: " & top.Text & " " & String.Join(" ", top.Controls.Cast(Of Control).Select(Function(c) c.Text)))
-                    idle = 0
-                    top.Close()
-                    Return
-                End If
-                If i >= Steps.Length Then Return
-                queued = True
-                ' Run outside the tick, so a step that opens a further dialog does not hold the timer.
-                top.BeginInvoke(Sub()
-                                    queued = False
-                                    ' Counted before it runs: a step that opens a dialog returns only after the next steps.
-                                    Dim k As Integer = i
-                                    i += 1
-                                    Try
-                                        If Steps(k)(top) Then idle = 0 Else i = k
-                                    Catch ex As Exception
-                                        problem = If(problem, ex.ToString())
-                                        top.Close()
-                                    End Try
-                                End Sub)
-            End Sub
-        timer.Start()
-        Try
-            Start()
-        Finally
-            timer.Dispose()
-        End Try
-        Assert.Null(problem)
-        Assert.Equal(Steps.Length, i)
-    End Sub
-
-    Private Shared Function Find(Of T As Control)(ByVal f As Control, ByVal Name As String) As T
-        Return CType(f.Controls.Find(Name, True)(0), T)
-    End Function
-
-    ''' <summary>A message box: clicks the button with the given caption ("Yes", "OK" ...).</summary>
-    Private Shared Function Answer(ByVal f As Form, ByVal Caption As String) As Boolean
-        For Each b As Button In f.Controls.OfType(Of Button)()
-            If b.Text.Replace("&", "") = Caption Then b.PerformClick() : Return True
-        Next
-        Return False
     End Function
 
     <Fact>
@@ -177,7 +90,7 @@ Public Class PrepConfigTests
         Dim main As New FFprep.MainForm
         Try
             main.Show()
-            Drive(Sub() Find(Of Button)(main, "BTNBackupIni").PerformClick(), Function(f) ChooseFile(f, file, "Save"))
+            Drive(Sub() Click(main, "BTNBackupIni"), Function(f) ChooseFile(f, file, "Save"))
             Assert.True(New IO.FileInfo(file).Length > 0)
 
             config.AsString(ConfigItem.Special1Name, ConfigClass.GlobalUser) = "nach der Sicherung"
@@ -185,7 +98,7 @@ Public Class PrepConfigTests
             config.Save(dlm)
             Assert.NotEqual(before, Ini2Rows(dlm))
 
-            Drive(Sub() Find(Of Button)(main, "BTNRestoreIni").PerformClick(), Function(f) ChooseFile(f, file, "Open"))
+            Drive(Sub() Click(main, "BTNRestoreIni"), Function(f) ChooseFile(f, file, "Open"))
             Assert.Equal(before, Ini2Rows(dlm))
         Finally
             main.Dispose()
@@ -219,11 +132,6 @@ Public Class PrepConfigTests
         End Using
         rows.Sort()
         Return rows
-    End Function
-
-    Private Shared Function Click(ByVal f As Control, ByVal Name As String) As Boolean
-        Find(Of Button)(f, Name).PerformClick()
-        Return True
     End Function
 
 End Class

@@ -1,5 +1,3 @@
-Imports System.Globalization
-Imports System.Reflection
 Imports FastFinderCommons
 Imports FastFinderCommons.Configuration
 Imports FFprep
@@ -11,36 +9,6 @@ Imports FFprep
 ''' the export's SELECT, against the server stand-in.
 ''' </summary>
 Public Class PrepExcelTests
-
-    ''' <summary>A DLM on the test server with the database, its tables and the three FastFinder roles, as FFprep creates them.</summary>
-    Private Shared Function OpenDLM() As DLM
-        TestEnvironment.UseServer()
-        Dim dlm As New DLM
-        dlm.ServerName = ConfigClass.ReadServername()
-        Try
-            dlm.GetRevision()
-        Catch ex As SqlException
-            Using master As New SqlConnection("Data Source=" & dlm.ServerName & ";Initial Catalog=master;User ID=" & dlm.LoginName & ";Password=")
-                master.Open()
-                Call New SqlCommand("CREATE DATABASE " & DLM.DatabaseName, master).ExecuteNonQuery()
-            End Using
-            For Each table As DLM.TableSpec In DLM.Tables
-                CreateDatabaseForm.CreateTable(dlm.sqlConnection, table)
-            Next
-        End Try
-        Dim server As New SQLDMO.SQLServer
-        server.LoginSecure = True
-        server.Connect(dlm.ServerName)
-        For Each roleName As String In New String() {"DLM_SldEdgePruefer", "DLM_SldEdgeViewers", "DLM_SldEdgeUsers"}
-            Try
-                server.Databases.Item(DLM.DatabaseName).DatabaseRoles.Add(New SQLDMO.DatabaseRole With {.Name = roleName})
-            Catch ex As Exception
-                ' the role exists already
-            End Try
-        Next
-        server.Close()
-        Return dlm
-    End Function
 
     ''' <summary>MainForm as UseNewServer leaves it: the server shown in TextBoxServer.</summary>
     Private Shared Function NewMainForm() As MainForm
@@ -54,43 +22,14 @@ Public Class PrepExcelTests
     ''' and fails the test, so nothing waits for a click under Xvfb.
     ''' </summary>
     Private Shared Function CallJob(ByVal Form As MainForm, ByVal Name As String, ByVal ParamArray Args() As Object) As Object
-        Dim shown As String = Nothing
-        Using timer As New Timer With {.Interval = 200}
-            AddHandler timer.Tick, Sub()
-                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().Where(Function(f) f IsNot Form).ToArray()
-                                           shown = If(shown, box.Text & ": " & String.Join(" ", box.Controls.Cast(Of Control)().Select(Function(c) c.Text)))
-                                           box.Close()
-                                       Next
-                                   End Sub
-            timer.Start()
-            Try
-                Return GetType(MainForm).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Form, Args)
-            Finally
-                Assert.Null(shown)
-            End Try
-        End Using
+        Dim result As Object = Nothing
+        Drive(Sub() result = CallPrivate(Form, Name, Args))
+        Return result
     End Function
 
-    ''' <summary>Runs Sql with parameters @p0, @p1, ...; each row comes back as its values joined by "|".</summary>
-    Private Shared Function Query(ByVal Dlm As DLM, ByVal Sql As String, ByVal ParamArray Args() As Object) As List(Of String)
-        Dim cmd As New SqlCommand(Sql, Dlm.sqlConnection)
-        For i As Integer = 0 To Args.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, If(Args(i), DBNull.Value))
-        Next
-        Dim rows As New List(Of String)
-        Using r As SqlDataReader = cmd.ExecuteReader()
-            While r.Read()
-                Dim values(r.FieldCount - 1) As Object
-                r.GetValues(values)
-                rows.Add(String.Join("|", values.Select(Function(v) Convert.ToString(v, CultureInfo.InvariantCulture))))
-            End While
-        End Using
-        Return rows
-    End Function
-
-    Private Shared Sub DropTable(ByVal Dlm As DLM, ByVal Table As String)
+    Private Shared Sub DropTable(ByVal Table As String)
         Try
-            Query(Dlm, "DROP TABLE " & Table)
+            Query("DROP TABLE " & Table)
         Catch ex As SqlException
             ' not there
         End Try
@@ -100,16 +39,16 @@ Public Class PrepExcelTests
     Public Sub Blattformat_TableMadeRepairedKept_RowReadBackAsExported()
         Dim dlm As DLM = OpenDLM()
         Dim form As MainForm = NewMainForm()
-        DropTable(dlm, "DLM_Blattformat")
+        DropTable("DLM_Blattformat")
         Assert.False(CBool(CallJob(form, "MaybeCreateBlattformat", dlm)))  ' created, with the grants
         Assert.False(CBool(CallJob(form, "MaybeCreateBlattformat", dlm)))  ' empty: offsets rebuilt as FLOAT
         ' ReadBlattformatExcel's statements for the sheet row (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle).
-        Query(dlm, "DELETE FROM DLM_Blattformat")
-        Query(dlm, "INSERT INTO DLM_Blattformat (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle) Values(@p0, @p1, @p2, @p3, @p4)",
+        Query("DELETE FROM DLM_Blattformat")
+        Query("INSERT INTO DLM_Blattformat (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle) Values(@p0, @p1, @p2, @p3, @p4)",
               "Normal.dft", "A3", 10.0, -7.25, "DIN_A3")
         Assert.True(CBool(CallJob(form, "MaybeCreateBlattformat", dlm)))   ' rows there: kept as they are
         Assert.Equal({"Normal.dft|A3|10|-7.25|DIN_A3"},
-                     Query(dlm, "SELECT Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle FROM DLM_Blattformat"))
+                     Query("SELECT Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle FROM DLM_Blattformat"))
         dlm.sqlConnection.Close()
     End Sub
 
@@ -117,17 +56,17 @@ Public Class PrepExcelTests
     Public Sub Schriftkopf_TableMadeThenKept_RowReadBackAsExported()
         Dim dlm As DLM = OpenDLM()
         Dim form As MainForm = NewMainForm()
-        DropTable(dlm, "DLM_Schriftkopf")
+        DropTable("DLM_Schriftkopf")
         Assert.False(CBool(CallJob(form, "MaybeCreateSchriftKopf", dlm, "DLM_Schriftkopf")))
         Assert.True(CBool(CallJob(form, "MaybeCreateSchriftKopf", dlm, "DLM_Schriftkopf")))
         ' ReadSchriftkopfXExcel's statements for a sheet row; its yes/no cells go through s2b.
         Dim yes As Func(Of Object, Boolean) = Function(cell) CBool(CallJob(form, "s2b", cell))
-        Query(dlm, "DELETE FROM DLM_Schriftkopf")
-        Query(dlm, "INSERT INTO DLM_Schriftkopf (Name, ID_Nr, Bezeichnung, Ja_Nein, UrsprungX, UrsprungY, Breite, Hoehe, MaxZeichen, L_Z_R, Schriftart, Schriftgrad, Fett, Kursiv, Unterstrichen, Farbe) " &
+        Query("DELETE FROM DLM_Schriftkopf")
+        Query("INSERT INTO DLM_Schriftkopf (Name, ID_Nr, Bezeichnung, Ja_Nein, UrsprungX, UrsprungY, Breite, Hoehe, MaxZeichen, L_Z_R, Schriftart, Schriftgrad, Fett, Kursiv, Unterstrichen, Farbe) " &
               "Values(@p0, @p1, @p2, @p3, @p4, @p5, @p6, @p7, @p8, @p9, @p10, @p11, @p12, @p13, @p14, @p15)",
               "Titel", "T1", "DLM_Titel", yes("Wahr"), 10.0, 20.0, 80.0, 5.0, 40.0, "L", "Arial", 3.5, yes("True"), yes("falsch"), yes(DBNull.Value), 255.0)
         Assert.Equal({"Titel|T1|DLM_Titel|True|10|20|80|5|40|L|Arial|3.5|True|False|False|255"},
-                     Query(dlm, "SELECT * FROM DLM_Schriftkopf"))
+                     Query("SELECT * FROM DLM_Schriftkopf"))
         dlm.sqlConnection.Close()
     End Sub
 
@@ -144,7 +83,7 @@ Public Class PrepExcelTests
         CallJob(form, "AddLineKat", dlm.sqlConnection, KatType.Bauteile, 0, 0, -1, -1, -1, "Vollwelle",
                 New String() {"Durchmesser", "Länge", Nothing, Nothing, Nothing, Nothing, "Masse"})
         Assert.Equal({"0|-1|-1|-1|-1|Wellen|||||||", "0|0|-1|-1|-1|Vollwelle|Durchmesser|Länge|||||Masse", "1|-1|-1|-1|-1|Lager|||||||"},
-                     Query(dlm, "SELECT * FROM DLM_Kategorien_Bauteile ORDER BY Kategorie_A, Kategorie_B, Kategorie_C, Kategorie_D, Kategorie_E"))
+                     Query("SELECT * FROM DLM_Kategorien_Bauteile ORDER BY Kategorie_A, Kategorie_B, Kategorie_C, Kategorie_D, Kategorie_E"))
         dlm.sqlConnection.Close()
     End Sub
 
@@ -162,7 +101,7 @@ Public Class PrepExcelTests
         config.AsString(allValues(Array.IndexOf(names, "Special1Name"))) = "Normteile"
         config.Save(dlm.sqlConnection)
         ' WriteUserExcel's SELECT, with the user in place of DLM.LoginName.
-        Dim rows As List(Of String) = Query(dlm, "Select Benutzer, Name, AsBoolean, AsInteger, AsString, AsObject FROM DLM_Ini2 WHERE  lower(Benutzer) = lower(@p0) ORDER BY Benutzer", user.ToUpper())
+        Dim rows As List(Of String) = Query("Select Benutzer, Name, AsBoolean, AsInteger, AsString, AsObject FROM DLM_Ini2 WHERE  lower(Benutzer) = lower(@p0) ORDER BY Benutzer", user.ToUpper())
         rows.Sort(StringComparer.Ordinal)
         Assert.Equal({user & "|LfdNr_Anzahl||4||", user & "|Special1Active|True|||", user & "|Special1Name|||Normteile|"}, rows)
         dlm.sqlConnection.Close()
