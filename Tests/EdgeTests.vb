@@ -27,6 +27,8 @@ Public Class EdgeTests
         config.AsString(ConfigItem.Data_DefaultTemplate_InPlace, Login) = Path.Combine(dir, "Vorlage.par")
         config.AsBoolean(ConfigItem.Data_IsShowReviewLayer_Drawing_ON_OFF, Login) = True
         config.AsString(ConfigItem.EMail, Split(Login, "\")(0) & "\pruefer") = "pruefer@example.com"
+        config.AsString(ConfigItem.SMTPHost_118, Login) = "localhost"
+        config.AsString(ConfigItem.DefaultSenderEMail_117, Login) = "konstrukteur@example.com"
         config.Save(dlm)
         If Query("SELECT Bezeichnung FROM DLM_Kategorien_Bauteile WHERE Kategorie_A = 901").Count = 0 Then
             Query("INSERT INTO DLM_Kategorien_Bauteile (Kategorie_A, Kategorie_B, Kategorie_C, Kategorie_D, Kategorie_E, Bezeichnung) VALUES (901, -1, -1, -1, -1, 'Wellen')")
@@ -179,18 +181,53 @@ Public Class EdgeTests
     End Sub
 
     <Fact>
-    Public Sub Command7_Pruefung_PutsTheDocumentInReviewAndOffersTheMail()
+    Public Sub Command7_Pruefung_PutsTheDocumentInReviewAndSendsTheMail()
         Dim part As String = NewDocument("p" & Id() & ".par")
-        Run(part, Command(7),
-            Fill("PrueferForm", "ButtonOK", "ComboBoxPruefer=pruefer"),
-            [On]("E_Mail", Function(f)
-                               Assert.Equal("pruefer (pruefer@example.com)", Find(Of TextBox)(f, "TBAn").Text)
-                               Return Click(f, "Abbruch")
-                           End Function))
+        ' The mail server the settings name: an SMTP listener on this machine's port 25.
+        Dim smtp As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 25)
+        smtp.Start()
+        Dim received As Threading.Tasks.Task(Of String) = Threading.Tasks.Task.Run(Function() ReceiveMail(smtp))
+        Try
+            Run(part, Command(7),
+                Fill("PrueferForm", "ButtonOK", "ComboBoxPruefer=pruefer"),
+                [On]("E_Mail", Function(f)
+                                   Assert.Equal("pruefer (pruefer@example.com)", Find(Of TextBox)(f, "TBAn").Text)
+                                   Return Click(f, "Senden")
+                               End Function))
+            Assert.True(received.Wait(10000))
+            Assert.Contains("RCPT TO:<pruefer@example.com>", received.Result)
+        Finally
+            smtp.Stop()
+        End Try
         Dim text As String = File.ReadAllText(part)
         Assert.Contains(Line("Property", "7", "3", "Status", "2"), text)
         Assert.Contains(Line("DLM_Freigegeben_von", "pruefer"), text)
     End Sub
+
+    ''' <summary>Takes one mail as an SMTP server does and returns all the client sent.</summary>
+    Private Shared Function ReceiveMail(ByVal Listener As Net.Sockets.TcpListener) As String
+        Using client As Net.Sockets.TcpClient = Listener.AcceptTcpClient(), stream As Net.Sockets.NetworkStream = client.GetStream()
+            Dim reader As New StreamReader(stream), writer As New StreamWriter(stream) With {.AutoFlush = True, .NewLine = vbCrLf}
+            Dim dialogue As New Text.StringBuilder()
+            Dim inData As Boolean = False
+            writer.WriteLine("220 localhost")
+            Do
+                Dim l As String = reader.ReadLine()
+                If l Is Nothing Then Exit Do
+                dialogue.AppendLine(l)
+                If inData Then
+                    If l = "." Then inData = False : writer.WriteLine("250 OK")
+                ElseIf l.StartsWith("DATA", StringComparison.OrdinalIgnoreCase) Then
+                    inData = True : writer.WriteLine("354 Go ahead")
+                ElseIf l.StartsWith("QUIT", StringComparison.OrdinalIgnoreCase) Then
+                    writer.WriteLine("221 Bye") : Exit Do
+                Else
+                    writer.WriteLine("250 OK")
+                End If
+            Loop
+            Return dialogue.ToString()
+        End Using
+    End Function
 
     <Fact>
     Public Sub Command8_Freigabe_StoresTheChosenStatus()
