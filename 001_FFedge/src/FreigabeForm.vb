@@ -6,7 +6,7 @@ Imports FastFinderCommons.Configuration
 ''' SolidEdgeFramework.DocumentStatus.
 ''' </summary>
 Friend Class FreigabeForm
-    Inherits System.Windows.Forms.Form
+    Inherits ChoiceForm
 
     Private Class StatusItem
         Public ReadOnly Text As String
@@ -21,7 +21,7 @@ Friend Class FreigabeForm
     End Class
 
     Public Sub New()
-        InitializeComponent()
+        InitializeComponent("FastFinder-Freigabe", "LabelStatus", "Neuer Status des Dokuments:", ListBoxStatus, 138)
         ' Each status of the document is offered under the text the settings give the same
         ' number, as the status is shown elsewhere.
         For Each Value As SolidEdgeFramework.DocumentStatus In [Enum].GetValues(GetType(SolidEdgeFramework.DocumentStatus))
@@ -53,66 +53,38 @@ Friend Class FreigabeForm
         If ListBoxStatus.SelectedIndex >= 0 Then Me.DialogResult = DialogResult.OK
     End Sub
 
-    Private WithEvents LabelStatus As System.Windows.Forms.Label
-    Private WithEvents ListBoxStatus As System.Windows.Forms.ListBox
-    Private WithEvents ButtonOK As System.Windows.Forms.Button
-    Private WithEvents ButtonCancel As System.Windows.Forms.Button
+    Private WithEvents ListBoxStatus As New System.Windows.Forms.ListBox With {.Name = "ListBoxStatus", .Height = 95}
+End Class
 
-    Private Sub InitializeComponent()
-        Me.LabelStatus = New System.Windows.Forms.Label
-        Me.ListBoxStatus = New System.Windows.Forms.ListBox
-        Me.ButtonOK = New System.Windows.Forms.Button
-        Me.ButtonCancel = New System.Windows.Forms.Button
+''' <summary>
+''' The layout FreigabeForm and PrueferForm share: a label over one input control, OK (disabled
+''' until the input holds a choice) and Abbrechen.
+''' </summary>
+Friend Class ChoiceForm
+    Inherits System.Windows.Forms.Form
+
+    Protected ButtonOK As System.Windows.Forms.Button
+
+    Protected Sub InitializeComponent(ByVal Caption As String, ByVal LabelName As String, ByVal LabelText As String, ByVal Input As System.Windows.Forms.Control, ByVal ButtonTop As Integer)
+        Dim Label As New System.Windows.Forms.Label With {.Name = LabelName, .Text = LabelText, .Location = New System.Drawing.Point(12, 9), .Size = New System.Drawing.Size(260, 20)}
+        Me.ButtonOK = New System.Windows.Forms.Button With {.Name = "ButtonOK", .Text = "OK", .DialogResult = System.Windows.Forms.DialogResult.OK, .Enabled = False,
+                                                          .Location = New System.Drawing.Point(116, ButtonTop), .Size = New System.Drawing.Size(75, 23), .TabIndex = 1}
+        Dim ButtonCancel As New System.Windows.Forms.Button With {.Name = "ButtonCancel", .Text = "Abbrechen", .DialogResult = System.Windows.Forms.DialogResult.Cancel,
+                                                                 .Location = New System.Drawing.Point(197, ButtonTop), .Size = New System.Drawing.Size(75, 23), .TabIndex = 2}
+        Input.Location = New System.Drawing.Point(12, 32)
+        Input.Width = 260
+        Input.TabIndex = 0
         Me.SuspendLayout()
-        '
-        'LabelStatus
-        '
-        Me.LabelStatus.Location = New System.Drawing.Point(12, 9)
-        Me.LabelStatus.Name = "LabelStatus"
-        Me.LabelStatus.Size = New System.Drawing.Size(260, 20)
-        Me.LabelStatus.Text = "Neuer Status des Dokuments:"
-        '
-        'ListBoxStatus
-        '
-        Me.ListBoxStatus.Location = New System.Drawing.Point(12, 32)
-        Me.ListBoxStatus.Name = "ListBoxStatus"
-        Me.ListBoxStatus.Size = New System.Drawing.Size(260, 95)
-        Me.ListBoxStatus.TabIndex = 0
-        '
-        'ButtonOK
-        '
-        Me.ButtonOK.DialogResult = System.Windows.Forms.DialogResult.OK
-        Me.ButtonOK.Enabled = False
-        Me.ButtonOK.Location = New System.Drawing.Point(116, 138)
-        Me.ButtonOK.Name = "ButtonOK"
-        Me.ButtonOK.Size = New System.Drawing.Size(75, 23)
-        Me.ButtonOK.TabIndex = 1
-        Me.ButtonOK.Text = "OK"
-        '
-        'ButtonCancel
-        '
-        Me.ButtonCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.ButtonCancel.Location = New System.Drawing.Point(197, 138)
-        Me.ButtonCancel.Name = "ButtonCancel"
-        Me.ButtonCancel.Size = New System.Drawing.Size(75, 23)
-        Me.ButtonCancel.TabIndex = 2
-        Me.ButtonCancel.Text = "Abbrechen"
-        '
-        'FreigabeForm
-        '
         Me.AcceptButton = Me.ButtonOK
-        Me.CancelButton = Me.ButtonCancel
-        Me.ClientSize = New System.Drawing.Size(284, 173)
-        Me.Controls.Add(Me.LabelStatus)
-        Me.Controls.Add(Me.ListBoxStatus)
-        Me.Controls.Add(Me.ButtonOK)
-        Me.Controls.Add(Me.ButtonCancel)
+        Me.CancelButton = ButtonCancel
+        Me.ClientSize = New System.Drawing.Size(284, ButtonTop + 35)
+        Me.Controls.AddRange(New System.Windows.Forms.Control() {Label, Input, Me.ButtonOK, ButtonCancel})
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
-        Me.Name = "FreigabeForm"
+        Me.Name = Me.GetType().Name
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent
-        Me.Text = "FastFinder-Freigabe"
+        Me.Text = Caption
         Me.ResumeLayout(False)
     End Sub
 End Class

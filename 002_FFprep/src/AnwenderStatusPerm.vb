@@ -25,9 +25,10 @@ Public Class AnwenderStatusPerm
 
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
         Me.StatusLabel2 = New FastFinderCommons.StatusLabel
-        Me.RadioButtonNein = New System.Windows.Forms.RadioButton
-        Me.RadioButtonDB = New System.Windows.Forms.RadioButton
-        Me.RadioButtonVerz = New System.Windows.Forms.RadioButton
+        Me.RadioButtonNein = NewRadioButton("RadioButtonNein", 150, DeletePermission.Disabled)
+        Me.RadioButtonNein.Checked = True
+        Me.RadioButtonDB = NewRadioButton("RadioButtonDB", 190, DeletePermission.Database)
+        Me.RadioButtonVerz = NewRadioButton("RadioButtonVerz", 230, DeletePermission.DatabaseAndFile)
         Me.SuspendLayout()
         '
         'StatusLabel2
@@ -43,31 +44,6 @@ Public Class AnwenderStatusPerm
         Me.StatusLabel2.TextDistance = 7
         Me.StatusLabel2.UseDescription = True
         '
-        'RadioButtonNein
-        '
-        Me.RadioButtonNein.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.RadioButtonNein.Checked = True
-        Me.RadioButtonNein.Location = New System.Drawing.Point(150, 0)
-        Me.RadioButtonNein.Name = "RadioButtonNein"
-        Me.RadioButtonNein.Size = New System.Drawing.Size(16, 16)
-        Me.RadioButtonNein.Tag = DeletePermission.Disabled
-        '
-        'RadioButtonDB
-        '
-        Me.RadioButtonDB.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.RadioButtonDB.Location = New System.Drawing.Point(190, 0)
-        Me.RadioButtonDB.Name = "RadioButtonDB"
-        Me.RadioButtonDB.Size = New System.Drawing.Size(16, 16)
-        Me.RadioButtonDB.Tag = DeletePermission.Database
-        '
-        'RadioButtonVerz
-        '
-        Me.RadioButtonVerz.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.RadioButtonVerz.Location = New System.Drawing.Point(230, 0)
-        Me.RadioButtonVerz.Name = "RadioButtonVerz"
-        Me.RadioButtonVerz.Size = New System.Drawing.Size(16, 16)
-        Me.RadioButtonVerz.Tag = DeletePermission.DatabaseAndFile
-        '
         'AnwenderStatusPerm
         '
         Me.Controls.Add(Me.RadioButtonVerz)
@@ -78,6 +54,12 @@ Public Class AnwenderStatusPerm
         Me.Size = New System.Drawing.Size(262, 16)
         Me.ResumeLayout(False)
     End Sub
+
+    ''' <summary>Das Optionsfeld einer Spalte: rechts verankert, für den Wert Tag.</summary>
+    Private Shared Function NewRadioButton(ByVal Name As String, ByVal X As Integer, ByVal Tag As DeletePermission) As System.Windows.Forms.RadioButton
+        Return New System.Windows.Forms.RadioButton With {.Name = Name, .Tag = Tag, .Location = New System.Drawing.Point(X, 0), .Size = New System.Drawing.Size(16, 16),
+                                                          .Anchor = System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right}
+    End Function
 
     ''' <summary>Der Dokumentstatus (0 bis 5), dessen Symbol und Bezeichnung die Zeile zeigt.</summary>
     Public Property Status() As Integer

@@ -3,17 +3,14 @@ Imports System.Runtime.Serialization
 Namespace Configuration
 
     ''' <summary>
-    ''' Rights of a user in group Anwender. Kept in DLM_Ini2.AsObject (see ConfigClass).
+    ''' What Anwender and Prüfer share. Its members come first in the data contract XML, as their
+    ''' names sort first, so the stored XML of both is as it was before this class.
     ''' </summary>
     <DataContract()> _
-    Public Class AnwenderPermissions
+    Public MustInherit Class DocumentPermissions
         <DataMember()> Private DeleteStatus As DeletePermission() = New DeletePermission(5) {}
-        <DataMember()> Private m_MayKat As Boolean = True
-        <DataMember()> Private m_MayKatAll As Boolean
-        <DataMember()> Private m_UndoFreigabe As Boolean
-        <DataMember()> Private m_UndoFreigabeAll As Boolean
 
-        ''' <summary>What the user may delete of his own documents in state Status (0 to 5).</summary>
+        ''' <summary>What the user may delete of (for Anwender: his own) documents in state Status (0 to 5).</summary>
         Public Property MayDeleteStatus(ByVal Status As Integer) As DeletePermission
             Get
                 Return DeleteStatus(Status)
@@ -23,45 +20,23 @@ Namespace Configuration
             End Set
         End Property
 
-        ''' <summary>May categorise his own documents.</summary>
-        Public Property MayKat() As Boolean
-            Get
-                Return m_MayKat
-            End Get
-            Set(ByVal Value As Boolean)
-                m_MayKat = Value
-            End Set
-        End Property
+        ''' <summary>May categorise (for Anwender: his own) documents.</summary>
+        <DataMember(Name:="m_MayKat")> Public Property MayKat() As Boolean = True
+    End Class
+
+    ''' <summary>
+    ''' Rights of a user in group Anwender. Kept in DLM_Ini2.AsObject (see ConfigClass).
+    ''' </summary>
+    <DataContract()> _
+    Public Class AnwenderPermissions
+        Inherits DocumentPermissions
 
         ''' <summary>May categorise all documents.</summary>
-        Public Property MayKatAll() As Boolean
-            Get
-                Return m_MayKatAll
-            End Get
-            Set(ByVal Value As Boolean)
-                m_MayKatAll = Value
-            End Set
-        End Property
-
+        <DataMember(Name:="m_MayKatAll")> Public Property MayKatAll() As Boolean
         ''' <summary>May undo the release of his own documents.</summary>
-        Public Property UndoFreigabe() As Boolean
-            Get
-                Return m_UndoFreigabe
-            End Get
-            Set(ByVal Value As Boolean)
-                m_UndoFreigabe = Value
-            End Set
-        End Property
-
+        <DataMember(Name:="m_UndoFreigabe")> Public Property UndoFreigabe() As Boolean
         ''' <summary>May undo the release of all documents.</summary>
-        Public Property UndoFreigabeAll() As Boolean
-            Get
-                Return m_UndoFreigabeAll
-            End Get
-            Set(ByVal Value As Boolean)
-                m_UndoFreigabeAll = Value
-            End Set
-        End Property
+        <DataMember(Name:="m_UndoFreigabeAll")> Public Property UndoFreigabeAll() As Boolean
     End Class
 
     ''' <summary>
@@ -69,37 +44,9 @@ Namespace Configuration
     ''' </summary>
     <DataContract()> _
     Public Class PrueferPermissions
-        <DataMember()> Private DeleteStatus As DeletePermission() = New DeletePermission(5) {}
-        <DataMember()> Private m_MayKat As Boolean = True
-        <DataMember()> Private m_MayUndoFreigabe As Boolean
+        Inherits DocumentPermissions
 
-        ''' <summary>What the user may delete of documents in state Status (0 to 5).</summary>
-        Public Property MayDeleteStatus(ByVal Status As Integer) As DeletePermission
-            Get
-                Return DeleteStatus(Status)
-            End Get
-            Set(ByVal Value As DeletePermission)
-                DeleteStatus(Status) = Value
-            End Set
-        End Property
-
-        Public Property MayKat() As Boolean
-            Get
-                Return m_MayKat
-            End Get
-            Set(ByVal Value As Boolean)
-                m_MayKat = Value
-            End Set
-        End Property
-
-        Public Property MayUndoFreigabe() As Boolean
-            Get
-                Return m_MayUndoFreigabe
-            End Get
-            Set(ByVal Value As Boolean)
-                m_MayUndoFreigabe = Value
-            End Set
-        End Property
+        <DataMember(Name:="m_MayUndoFreigabe")> Public Property MayUndoFreigabe() As Boolean
     End Class
 
     ''' <summary>
