@@ -327,6 +327,36 @@ Namespace SolidEdgeStandIn
         End Function
     End Class
 
+    ''' <summary>A property set as a library shows it: Item takes a name or an index counted from first.</summary>
+    Public MustInherit Class PropertyList(Of TProperty)
+        Friend ReadOnly s As PropSet
+        Private ReadOnly first As Integer, wrap As Func(Of PropEntry, TProperty)
+
+        Friend Sub New(s As PropSet, first As Integer, wrap As Func(Of PropEntry, TProperty))
+            Me.s = s : Me.first = first : Me.wrap = wrap
+        End Sub
+
+        Public ReadOnly Property Count As Integer
+            Get
+                Return s.Items.Count
+            End Get
+        End Property
+
+        Default Public ReadOnly Property Item(Index As Object) As TProperty
+            Get
+                Dim p As PropEntry = If(TypeOf Index Is String, s.ByName(CStr(Index)), s.Items.ElementAtOrDefault(CInt(Index) - first))
+                If p Is Nothing Then Throw New ArgumentException("No property " & CStr(Index) & " in " & s.Name)
+                Return wrap(p)
+            End Get
+        End Property
+
+        Public Function PropertyByID(ID As Integer) As TProperty
+            Dim p As PropEntry = s.ByID(ID)
+            If p Is Nothing Then Throw New ArgumentException("No property with ID " & ID & " in " & s.Name)
+            Return wrap(p)
+        End Function
+    End Class
+
     ''' <summary>One link of a document (occurrence, weldment model, model link), by its position.</summary>
     Public MustInherit Class LinkedFile
         Friend ReadOnly Doc As SolidEdgeFramework.SolidEdgeDocument, Index As Integer

@@ -42,31 +42,11 @@ Namespace SolidEdgeFileProperties
 
     ''' <summary>One property set of a file; Item takes a name or a 0-based index.</summary>
     Public Class Properties
-        Private ReadOnly s As PropSet
+        Inherits PropertyList(Of [Property])
 
         Friend Sub New(s As PropSet)
-            Me.s = s
+            MyBase.New(s, 0, Function(p) New [Property](p))
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return s.Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(Index As Object) As [Property]
-            Get
-                Dim p As PropEntry = If(TypeOf Index Is String, s.ByName(CStr(Index)), s.Items.ElementAtOrDefault(CInt(Index)))
-                If p Is Nothing Then Throw New ArgumentException("No property " & CStr(Index) & " in " & s.Name)
-                Return New [Property](p)
-            End Get
-        End Property
-
-        Public Function PropertyByID(ID As Integer) As [Property]
-            Dim p As PropEntry = s.ByID(ID)
-            If p Is Nothing Then Throw New ArgumentException("No property with ID " & ID & " in " & s.Name)
-            Return New [Property](p)
-        End Function
     End Class
 
     Public Class [Property]

@@ -500,31 +500,11 @@ Namespace SolidEdgeFramework
 
     ''' <summary>One property set of a document; Item takes a name or a 1-based index.</summary>
     Public Class Properties
-        Private ReadOnly s As PropSet
+        Inherits PropertyList(Of [Property])
 
         Friend Sub New(s As PropSet)
-            Me.s = s
+            MyBase.New(s, 1, Function(p) New [Property](s, p))
         End Sub
-
-        Public ReadOnly Property Count As Integer
-            Get
-                Return s.Items.Count
-            End Get
-        End Property
-
-        Default Public ReadOnly Property Item(Index As Object) As [Property]
-            Get
-                Dim p As PropEntry = If(TypeOf Index Is String, s.ByName(CStr(Index)), s.Items.ElementAtOrDefault(CInt(Index) - 1))
-                If p Is Nothing Then Throw New ArgumentException("No property " & CStr(Index) & " in " & s.Name)
-                Return New [Property](s, p)
-            End Get
-        End Property
-
-        Public Function PropertyByID(ID As Integer) As [Property]
-            Dim p As PropEntry = s.ByID(ID)
-            If p Is Nothing Then Throw New ArgumentException("No property with ID " & ID & " in " & s.Name)
-            Return New [Property](s, p)
-        End Function
 
         Public Function Add(Name As String, Value As Object) As [Property]
             Return New [Property](s, s.Add(Name, Value))
