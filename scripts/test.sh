@@ -1,9 +1,11 @@
 #!/usr/bin/env bash
-# Runs all tests: starts the SQL Server stand-in on a free local port, runs the xunit tests under Mono and Xvfb,
+# Runs all tests: starts the SQL Server stand-in on port FF_PORT (default 1433), runs the xunit tests under Mono and Xvfb,
 # stops the stand-in and prints "N passed, N failed". Expects a built tree (dotnet build FF.sln).
 set -uo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
+# The add-in looks for FastFinderCommons.dll beside the host's executable (under Mono: the mono binary's folder).
+cp bin/FastFinderCommons.dll "$(dirname "$(readlink -f "$(command -v mono)")")/"
 port=${FF_PORT:-1433}
 data=$(mktemp -d /tmp/ff-sqldata.XXXX)
 mono bin/SqlServerStandIn.exe --port "$port" --data "$data" >"$data/server.log" 2>&1 &
