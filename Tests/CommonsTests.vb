@@ -53,4 +53,12 @@ Public Class CommonsTests
         loaded.Save(dlm)
     End Sub
 
+    <Fact>
+    Public Sub LicenceFileWithoutTheVendorsSignatureIsRefused()
+        Dim folder As String = NewFolder("licence-")
+        Assert.ThrowsAny(Of Exception)(Function() New Licence(Licence.GetFilename(folder)))
+        IO.File.WriteAllText(Licence.GetFilename(folder), "AnzahlUser=99" & vbLf & "AnzahlViewer=99" & vbLf & "Signatur=" & Convert.ToBase64String(New Byte(255) {}) & vbLf)
+        Assert.ThrowsAny(Of Exception)(Function() New Licence(Licence.GetFilename(folder)))
+    End Sub
+
 End Class
