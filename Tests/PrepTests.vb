@@ -43,11 +43,11 @@ Public Class PrepTests
     End Function
 
     ''' <summary>The add wizard's steps for every document in Folder; the result page must count Count added.</summary>
-    Private Shared Function AddDocumentsSteps(ByVal Folder As String, ByVal Count As Integer) As Func(Of Form, Boolean)()
+    Private Shared Function AddDocumentsSteps(ByVal Folder As String, ByVal Count As Integer, Optional ByVal Target As String = Nothing, Optional ByVal Method As Integer = 0) As Func(Of Form, Boolean)()
         Return {MainShows("Entfernen", "ButtonAddToDB"),
                 [On](Of AddToDBForm)(Function(w)
                                          ' What MI_SelectFolder_Click does with the folder dialog's choice.
-                                         CallPrivate(w, "AddFolderToSelection", Folder, False, Nothing, 0)
+                                         CallPrivate(w, "AddFolderToSelection", Folder, False, Target, Method)
                                          CallPrivate(w, "SelectedFilesChanged", True)
                                          Return Click(w, "ButtonNext")
                                      End Function),
@@ -118,6 +118,18 @@ Public Class PrepTests
         Assert.Equal("DIN 17100", Query("SELECT b.Wert FROM DLM_SldEdgeDoksBenutzDef b, DLM_SldEdgeDoks d WHERE b.DokID = d.DokID AND d.filename = @p0 AND b.Name = 'WerkstoffNorm'", part).Single())
         Assert.Equal(part, Query("SELECT v.Partfilename FROM DLM_VerbAssembPart v, DLM_SldEdgeDoks d WHERE v.AssembDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Getriebe.asm")).Single())
         Assert.Equal(part, Query("SELECT v.Modellfilename FROM DLM_VerbDraftModell v, DLM_SldEdgeDoks d WHERE v.DraftDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Welle.dft")).Single())
+    End Sub
+
+    <Fact>
+    Public Sub AddDocuments_OutsideTheWatchFolder_MovedIntoIt()
+        Dim folder As String = MakeDocuments()
+        Dim outside As String = NewFolder("outside-")
+        File.WriteAllText(Path.Combine(outside, "Lager.par"), "")
+        ' What AskForImportPathAndMethod returns for "verschieben" into the folder Folder.
+        RunFFprep(AddDocumentsSteps(outside, 1, folder, 1).Concat({MainShows("Entfernen", Close:=True)}).ToArray())
+        Assert.False(File.Exists(Path.Combine(outside, "Lager.par")))
+        Assert.True(File.Exists(Path.Combine(folder, "Lager.par")))
+        Assert.Equal({"Lager.par"}, Documents(folder))
     End Sub
 
     <Fact>
