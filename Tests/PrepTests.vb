@@ -70,15 +70,22 @@ Public Class PrepTests
     End Function
 
     <Fact>
-    Public Sub StartShowsServerAndDatabaseState_ClosingSavesServer()
+    Public Sub StartShowsServerAndDatabaseState_ChangedServerSavedOnClosing()
         Dim exists As Boolean = DatabaseExists()
+        Dim changed As String = TestEnvironment.ServerName.ToUpper()
         RunFFprep([On](Of MainForm)(Function(f)
                                         Assert.Equal(TestEnvironment.ServerName, Find(Of TextBox)(f, "TextBoxServer").Text)
                                         Assert.True(Find(Of Button)(f, "ButtonConfigure").Enabled)
-                                        Return True
+                                        Return Click(f, "ButtonDBWechseln")
                                     End Function),
+                  Function(box)
+                      ' Utils.InputStringBox: the server name as the user types it.
+                      box.Controls.OfType(Of TextBox)().Single().Text = changed
+                      Return Answer(box, "OK")
+                  End Function,
+                  [On](Of MainForm)(Function(f) Find(Of TextBox)(f, "TextBoxServer").Text = changed),
                   MainShows(If(exists, "Entfernen", "Erstellen"), Close:=True))
-        Assert.Equal(TestEnvironment.ServerName, ConfigClass.ReadServername())
+        Assert.Equal(changed, ConfigClass.ReadServername())
     End Sub
 
     <Fact>
