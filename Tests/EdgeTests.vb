@@ -304,11 +304,17 @@ Public Class EdgeTests
     End Sub
 
     <Fact>
-    Public Sub CreateInPlacePartUI_ReturnsTheChosenFileAndTemplate()
+    Public Sub CreateInPlacePartUI_ReturnsTheChosenFileAndTemplate_PartWrittenToDatabaseWhenItOpens()
         Dim n As String = Id()
         Dim filename As String = Nothing, title As String = Nothing, template As String = Nothing
         Run(NewDocument("g" & n & ".asm"),
-            Sub(h) Assert.Equal(0, CType(h.Application.FileUIEvents, SolidEdgeFramework.FileUIEvents).CreateInPlacePartUI(filename, title, template)),
+            Sub(h)
+                Assert.Equal(0, CType(h.Application.FileUIEvents, SolidEdgeFramework.FileUIEvents).CreateInPlacePartUI(filename, title, template))
+                ' The CAD program makes the part from the template and opens it.
+                File.Copy(template, filename)
+                h.OpenDocument(filename)
+                Assert.Equal("vor" & n & ".par", Row("Dateiname", filename))
+            End Sub,
             Fill("CreateInPlacePartForm", "ButtonOK", "TextBoxFilename=vor" & n & ".par"))
         Assert.Equal(Path.Combine(Folder, "vor" & n & ".par"), filename)
         Assert.Equal(Path.Combine(Folder, "Vorlage.par"), template)
