@@ -3,11 +3,5 @@
 set -uo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-port=${FF_PORT:-1433}
-data=${FF_DATA:-$HOME/.ff-sqldata}
-mkdir -p "$data"
-if ! (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null; then
-  mono bin/SqlServerStandIn.exe --port "$port" --data "$data" >"$data/server.log" 2>&1 &
-  for i in $(seq 1 100); do (exec 3<>/dev/tcp/127.0.0.1/$port) 2>/dev/null && break; sleep 0.2; done
-fi
+source scripts/sqlserver.sh
 if [ -n "${DISPLAY:-}" ]; then exec mono bin/FFprep.exe "$@"; else exec xvfb-run -a mono bin/FFprep.exe "$@"; fi
