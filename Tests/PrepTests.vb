@@ -17,10 +17,10 @@ Public Class PrepTests
 
     ''' <summary>
     ''' A part with custom properties, an assembly using it and a drawing of it, in a new folder
-    ''' that also becomes the watch folder.
+    ''' two levels below the watch folder.
     ''' </summary>
     Private Shared Function MakeDocuments() As String
-        Dim folder As String = Path.Combine(NewFolder("ffprep-"), "Proj")
+        Dim folder As String = Path.Combine(NewFolder("ffprep-"), "Proj", "Sub")
         Directory.CreateDirectory(folder)
         Dim part As String = Path.Combine(folder, "Welle.par")
         File.WriteAllText(part, "Set" & vbTab & "Custom" & vbLf &
@@ -35,8 +35,7 @@ Public Class PrepTests
         Dim dlm As DLM = OpenDLM()
         Dim config As New ConfigClass()
         config.Load(dlm.sqlConnection, ConfigClass.GlobalUser)
-        ' With the separator at its end: the code splits the levels below it at "\" only.
-        config.AsString(ConfigItem.WatchFolder, ConfigClass.GlobalUser) = Path.GetDirectoryName(folder) & Path.DirectorySeparatorChar
+        config.AsString(ConfigItem.WatchFolder, ConfigClass.GlobalUser) = Path.GetDirectoryName(Path.GetDirectoryName(folder))
         config.Save(dlm.sqlConnection)
         dlm.sqlConnection.Close()
         Return folder
@@ -121,7 +120,7 @@ Public Class PrepTests
         RunFFprep(AddDocumentsSteps(folder, 3).Concat({MainShows("Entfernen", Close:=True)}).ToArray())
 
         Assert.Equal({"Getriebe.asm", "Welle.dft", "Welle.par"}, Documents(folder))
-        Assert.Equal("A-100|Welle|01|Proj", Query("SELECT ArtikelNr, DokuBez, RevBez, EbeneA FROM DLM_SldEdgeDoks WHERE filename = @p0", part).Single())
+        Assert.Equal("A-100|Welle|01|Proj|Sub", Query("SELECT ArtikelNr, DokuBez, RevBez, EbeneA, EbeneB FROM DLM_SldEdgeDoks WHERE filename = @p0", part).Single())
         Assert.Equal("DIN 17100", Query("SELECT b.Wert FROM DLM_SldEdgeDoksBenutzDef b, DLM_SldEdgeDoks d WHERE b.DokID = d.DokID AND d.filename = @p0 AND b.Name = 'WerkstoffNorm'", part).Single())
         Assert.Equal(part, Query("SELECT v.Partfilename FROM DLM_VerbAssembPart v, DLM_SldEdgeDoks d WHERE v.AssembDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Getriebe.asm")).Single())
         Assert.Equal(part, Query("SELECT v.Modellfilename FROM DLM_VerbDraftModell v, DLM_SldEdgeDoks d WHERE v.DraftDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Welle.dft")).Single())

@@ -523,12 +523,12 @@ Module Data
                 If Directory.Length > WatchDirectoryLength Then
                     'das Überwachte Verzeichnis ist nicht die Datei selbst
                     Ebenen(0) = Directory.Substring(WatchDirectoryLength)
-                    If Ebenen(0).StartsWith("\") Then
+                    If Ebenen(0).StartsWith(IO.Path.DirectorySeparatorChar) Then
                         'abführenden Backslash entfernen
                         Ebenen(0) = Ebenen(0).Substring(1)
                     End If
 
-                    Dim Arr() As String = Split(Ebenen(0), "\")
+                    Dim Arr() As String = Split(Ebenen(0), IO.Path.DirectorySeparatorChar)
                     Dim Count As Integer = Arr.Length
                     If Count > 0 Then
                         For i As Integer = 0 To Count - 1

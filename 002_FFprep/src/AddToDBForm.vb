@@ -1328,13 +1328,13 @@ Public Class AddToDBForm
 
             ' A watch folder without a trailing backslash leaves one at the start of the
             ' remainder.
-            If strEbene(0).StartsWith("\") Then
+            If strEbene(0).StartsWith(IO.Path.DirectorySeparatorChar) Then
                 strEbene(0) = strEbene(0).Substring(1)
             End If
 
             iLenStdPfad = 0
 
-            aDes = Split(strEbene(0), "\")
+            aDes = Split(strEbene(0), IO.Path.DirectorySeparatorChar)
             iNumEbenen = aDes.Length
 
             If iNumEbenen > 0 Then
