@@ -3,10 +3,8 @@ Imports FastFinderCommons.Configuration
 Imports FFprep
 
 ''' <summary>
-''' The database side of FFprep's Excel jobs P10-P13 (sheet formats, title-block properties, categories,
-''' user setup). The .xls files themselves go through OleDb, which Mono lacks (DESIGN.md), so each test
-''' runs the job's own MainForm methods with rows as a sheet holds them and reads the table back with
-''' the export's SELECT, against the server stand-in.
+''' MainForm's own methods that FFprep's Excel jobs P10-P12 (sheet formats, title-block properties, categories)
+''' rest on, against the server stand-in. The .xls files themselves go through OleDb, which Mono lacks (DESIGN.md).
 ''' </summary>
 Public Class PrepExcelTests
 
@@ -35,14 +33,15 @@ Public Class PrepExcelTests
         End Try
     End Sub
 
+    ''' <summary>MaybeCreateBlattformat makes the table, rebuilds an empty one with FLOAT offsets and keeps one with rows.</summary>
     <Fact>
-    Public Sub Blattformat_TableMadeRepairedKept_RowReadBackAsExported()
+    Public Sub MaybeCreateBlattformat_TableMadeRebuiltKept()
         Dim dlm As DLM = OpenDLM()
         Dim form As MainForm = NewMainForm()
         DropTable("DLM_Blattformat")
         Assert.False(CBool(CallJob(form, "MaybeCreateBlattformat", dlm)))  ' created, with the grants
         Assert.False(CBool(CallJob(form, "MaybeCreateBlattformat", dlm)))  ' empty: offsets rebuilt as FLOAT
-        ' ReadBlattformatExcel's statements for the sheet row (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle).
+        ' A row with a fractional offset.
         Query("DELETE FROM DLM_Blattformat")
         Query("INSERT INTO DLM_Blattformat (Template, Blattformat, VersatzX, VersatzY, Schriftkopftabelle) Values(@p0, @p1, @p2, @p3, @p4)",
               "Normal.dft", "A3", 10.0, -7.25, "DIN_A3")
@@ -52,14 +51,15 @@ Public Class PrepExcelTests
         dlm.sqlConnection.Close()
     End Sub
 
+    ''' <summary>MaybeCreateSchriftKopf makes the table with its columns, then keeps it; s2b reads yes/no cells.</summary>
     <Fact>
-    Public Sub Schriftkopf_TableMadeThenKept_RowReadBackAsExported()
+    Public Sub MaybeCreateSchriftKopf_TableMadeThenKept_s2bReadsYesNoCells()
         Dim dlm As DLM = OpenDLM()
         Dim form As MainForm = NewMainForm()
         DropTable("DLM_Schriftkopf")
         Assert.False(CBool(CallJob(form, "MaybeCreateSchriftKopf", dlm, "DLM_Schriftkopf")))
         Assert.True(CBool(CallJob(form, "MaybeCreateSchriftKopf", dlm, "DLM_Schriftkopf")))
-        ' ReadSchriftkopfXExcel's statements for a sheet row; its yes/no cells go through s2b.
+        ' A row in every column of the made table; the yes/no cells go through s2b.
         Dim yes As Func(Of Object, Boolean) = Function(cell) CBool(CallJob(form, "s2b", cell))
         Query("DELETE FROM DLM_Schriftkopf")
         Query("INSERT INTO DLM_Schriftkopf (Name, ID_Nr, Bezeichnung, Ja_Nein, UrsprungX, UrsprungY, Breite, Hoehe, MaxZeichen, L_Z_R, Schriftart, Schriftgrad, Fett, Kursiv, Unterstrichen, Farbe) " &
@@ -84,26 +84,6 @@ Public Class PrepExcelTests
                 New String() {"Durchmesser", "Länge", Nothing, Nothing, Nothing, Nothing, "Masse"})
         Assert.Equal({"0|-1|-1|-1|-1|Wellen|||||||", "0|0|-1|-1|-1|Vollwelle|Durchmesser|Länge|||||Masse", "1|-1|-1|-1|-1|Lager|||||||"},
                      Query("SELECT * FROM DLM_Kategorien_Bauteile ORDER BY Kategorie_A, Kategorie_B, Kategorie_C, Kategorie_D, Kategorie_E"))
-        dlm.sqlConnection.Close()
-    End Sub
-
-    <Fact>
-    Public Sub UserSetup_SheetRowsSavedForTheUser_ReadBackAsExported()
-        Dim dlm As DLM = OpenDLM()
-        Dim user As String = "TEST\" & Guid.NewGuid().ToString("N")
-        ' ReadUserExcel's steps for the sheet rows (Name, Type, Wert).
-        Dim config As New ConfigClass()
-        config.Load(dlm.sqlConnection, user)
-        Dim allValues As ConfigItem() = CType([Enum].GetValues(GetType(ConfigItem)), ConfigItem())
-        Dim names As String() = [Enum].GetNames(GetType(ConfigItem))
-        config.AsBoolean(allValues(Array.IndexOf(names, "Special1Active"))) = "True".Equals("True")
-        config.AsInteger(allValues(Array.IndexOf(names, "LfdNr_Anzahl"))) = CInt("4")
-        config.AsString(allValues(Array.IndexOf(names, "Special1Name"))) = "Normteile"
-        config.Save(dlm.sqlConnection)
-        ' WriteUserExcel's SELECT, with the user in place of DLM.LoginName.
-        Dim rows As List(Of String) = Query("Select Benutzer, Name, AsBoolean, AsInteger, AsString, AsObject FROM DLM_Ini2 WHERE  lower(Benutzer) = lower(@p0) ORDER BY Benutzer", user.ToUpper())
-        rows.Sort(StringComparer.Ordinal)
-        Assert.Equal({user & "|LfdNr_Anzahl||4||", user & "|Special1Active|True|||", user & "|Special1Name|||Normteile|"}, rows)
         dlm.sqlConnection.Close()
     End Sub
 

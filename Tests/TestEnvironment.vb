@@ -13,12 +13,10 @@ Public Module TestEnvironment
     Private prepared As Boolean
     Public ReadOnly Login As String = Environment.UserDomainName & "\" & Environment.UserName
 
-    ''' <summary>The server the stand-in listens on, as scripts/test.sh hands it over.</summary>
+    ''' <summary>The server the stand-in listens on, as scripts/test.sh hands it over; there is no default, as a test deletes the database.</summary>
     Public ReadOnly Property ServerName As String
         Get
-            Dim name As String = Environment.GetEnvironmentVariable("FF_SQLSERVER")
-            If String.IsNullOrEmpty(name) Then name = "localhost"
-            Return name
+            Return Environment.GetEnvironmentVariable("FF_SQLSERVER")
         End Get
     End Property
 

@@ -1,6 +1,5 @@
 Imports FastFinderCommons
 Imports FastFinderCommons.FilterTypes
-Imports FastFinderCommons.GARRIVAN
 
 ''' <summary>
 ''' Lists the values of a draft's first model, so that the user can tick those the draft takes
