@@ -1,7 +1,8 @@
 ' Stand-in for the Solid Edge program (Edge.exe) in its part towards the FFedge add-in, and no more: it creates the
 ' application (SolidEdgeInterop), makes the add-in by its ProgId, connects it, opens a document, sends the add-in's
-' commands through the connection point the add-in advised, saves, closes, quits and disconnects.
-'   mono SolidEdgeHost.exe <document file> [command ids...]
+' commands through the connection point the add-in advised, creates a part in place in an assembly ("inplace"), saves,
+' closes, quits and disconnects.
+'   mono SolidEdgeHost.exe <document file> [command ids | inplace ...]
 Imports System.IO
 Imports System.Reflection
 Imports SolidEdgeFramework
@@ -43,6 +44,21 @@ Public Class Host
         Return AddIn.FireCommand(commandId)
     End Function
 
+    ''' <summary>
+    ''' Creates a part in place in the active assembly: asks the add-in for the part's file and template
+    ''' (OnCreateInPlacePartUI) and, when it answered 0 with a file, makes the part from the template and opens it.
+    ''' Returns the add-in's HRESULT.
+    ''' </summary>
+    Public Function CreateInPlacePart(ByRef filename As String) As Integer
+        Dim title As String = Nothing, template As String = Nothing
+        Dim hr As Integer = CType(Application.FileUIEvents, FileUIEvents).CreateInPlacePartUI(filename, title, template)
+        If hr = 0 AndAlso Not String.IsNullOrEmpty(filename) Then
+            File.Copy(template, filename)
+            OpenDocument(filename)
+        End If
+        Return hr
+    End Function
+
     ''' <summary>Saves and closes every open document (BeforeDocumentSave, BeforeDocumentClose).</summary>
     Public Sub SaveAndCloseAll()
         For Each doc As SolidEdgeDocument In Application.Documents.Cast(Of SolidEdgeDocument)().ToArray()
@@ -59,7 +75,7 @@ Public Class Host
 
     Public Shared Function Run(args As String()) As Integer
         If args.Length = 0 Then
-            Console.Error.WriteLine("usage: SolidEdgeHost.exe <document file> [command ids...]")
+            Console.Error.WriteLine("usage: SolidEdgeHost.exe <document file> [command ids | inplace ...]")
             Return 2
         End If
         Dim h As New Host
@@ -69,7 +85,14 @@ Public Class Host
             Console.WriteLine("command {0}: {1}", c.Key, c.Value.Split(ControlChars.Lf)(1))
         Next
         For Each a As String In args.Skip(1)
-            Console.WriteLine("OnCommand({0}): HRESULT 0x{1:X8}", a, h.FireCommand(CInt(a)))
+            If a <> "inplace" Then
+                Console.WriteLine("OnCommand({0}): HRESULT 0x{1:X8}", a, h.FireCommand(CInt(a)))
+            ElseIf h.Application.ActiveDocumentType <> DocumentTypeConstants.igAssemblyDocument Then
+                Console.WriteLine("inplace: a part is created in place only in an assembly")
+            Else
+                Dim part As String = Nothing
+                Console.WriteLine("OnCreateInPlacePartUI: HRESULT 0x{0:X8}, part {1}", h.CreateInPlacePart(part), part)
+            End If
         Next
         h.SaveAndCloseAll()
         h.Quit()

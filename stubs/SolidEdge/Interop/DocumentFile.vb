@@ -22,8 +22,8 @@
 '   TextBox    x y z width height text font size bold italic underline color halign valign placement textscale
 '                                          a text box on the Sheet above; x y z is its origin (top left corner), in m
 ' The document type comes from the extension. The document status is ExtendedSummaryInformation ID 7.
-' A new document (a missing or empty file), and for what a file does not list (a property set, the units, the
-' sheets), has: SummaryInformation (Title 2, Subject 3, Author 4, Keywords 5, Comments 6, Template 7, Last Author 8,
+' A new document (a missing or empty file), and for what a file does not list (a property set or a property of one,
+' the units, the sheets), has: SummaryInformation (Title 2, Subject 3, Author 4, Keywords 5, Comments 6, Template 7, Last Author 8,
 ' Revision Number 9, Creation Date 12, Last Save Date 13), DocumentSummaryInformation (Category 2, Manager 14,
 ' Company 15), ProjectInformation (Document Number 2, Revision 3, Project Name 4), ExtendedSummaryInformation (Status 7;
 ' parts and sheet metal also Do Not Section 14), MechanicalModeling (Material 3), an empty Custom set, the mass unit
@@ -184,10 +184,15 @@ Namespace SolidEdgeStandIn
                 Dim f() As String = line.Split(ControlChars.Tab).Select(AddressOf Unescape).ToArray()
                 Select Case f(0)
                     Case "Set"
-                        d.Sets.RemoveAll(Function(x) x.Name = f(1))
-                        pset = New PropSet(d, f(1))
-                        d.Sets.Add(pset)
-                    Case "Property" : pset.Items.Add(New PropEntry(f(3), CInt(f(1)), ParseValue(CInt(f(2)), f(4))))
+                        ' The listed properties are laid over the set's defaults.
+                        pset = d.Sets.Find(Function(x) x.Name = f(1))
+                        If pset Is Nothing Then
+                            pset = New PropSet(d, f(1))
+                            d.Sets.Add(pset)
+                        End If
+                    Case "Property"
+                        pset.Items.RemoveAll(Function(x) x.ID = CInt(f(1)))
+                        pset.Items.Add(New PropEntry(f(3), CInt(f(1)), ParseValue(CInt(f(2)), f(4))))
                     Case "Link" : d.Links.Add(f(1))
                     Case "Model" : d.Models.Add({Num(f(1)), Num(f(2))})
                     Case "UserPhysical" : d.UserPhysical = {Num(f(1)), Num(f(2)), Num(f(3))}
