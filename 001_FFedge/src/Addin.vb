@@ -107,7 +107,7 @@ Public Class Addin
                 Dim myDoc As SolidEdgeFramework.SolidEdgeDocument = Data.seApp.ActiveDocument
                 ' The active document is closed without saving changes; connection then
                 ' continues below.
-                myDoc.Close(False, Missing.Value, Missing.Value)
+                If myDoc IsNot Nothing Then myDoc.Close(False, Missing.Value, Missing.Value)
 
             End If
 
@@ -308,7 +308,7 @@ Public Class Addin
 
         Try
             'Lösen des Anwendungsteilnehmerbindung.
-            addinEventsHandler.Dispose()
+            If addinEventsHandler IsNot Nothing Then addinEventsHandler.Dispose()
             ' The configuration is saved while seApp is still alive. An exception here or in
             ' Dispose above jumps to the Catch, which exits before seApp is released and
             ' before the forced collection.
@@ -546,6 +546,7 @@ Public Class Addin
                                 MHSF = New MetadatenForm(CType(theDocument, SolidEdgeFramework.SolidEdgeDocument))
                                 MHSF.Text = "Pflichtfeldeingabe " & "(" & myFFDocument.SEDocument.Name & ")" & ": " & ErrorString
                                 Result = MHSF.ShowDialog()
+                                MHSF.Dispose()
                             End While
                         Catch ex As Exception
 
@@ -784,7 +785,7 @@ Public Class Addin
                 Document.Original = New FFDocument(CType(Data.seApp.ActiveDocument, SolidEdgeFramework.SolidEdgeDocument))
                 ' Collapses doubled backslashes, as when a folder ending in "\" is joined with
                 ' "\".
-                Document.Template = Template.Replace("\\", "\")
+                Document.Template = If(Template.StartsWith("\\"), "\", "") & Template.Replace("\\", "\")
                 If Document.ShowDialog() = DialogResult.OK Then
                     Try
                         Filename = Document.Filename
