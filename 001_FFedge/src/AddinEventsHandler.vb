@@ -180,7 +180,7 @@ Public Class AddinEventsHandler
 					End Try
 
 					'Ausgabe der verschiedenen Info&Statusvariablen zum Dialogboxinhalt
-					If fffrom.MayKat Then
+					If MayKat Then
 						katrights = "darf Kategorisieren!"
 					Else
 						katrights = "darf nicht Kategorisieren!"
