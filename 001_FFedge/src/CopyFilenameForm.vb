@@ -129,4 +129,10 @@ Friend Class CopyFilenameForm
             End If
         End With
     End Sub
+
+    Private Sub CopyFilenameForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        If Not Me.frmAssiDateiname Is Nothing Then
+            Me.frmAssiDateiname.Dispose()
+        End If
+    End Sub
 End Class
