@@ -71,6 +71,8 @@ Friend Class CreateInPlacePartForm
             ' Filename takes the template's extension, e.g. "C:\A\b.par" with "t.psm" becomes
             ' "C:\A\b.psm".
             Me.Filename = System.IO.Path.ChangeExtension(Me.Filename, System.IO.Path.GetExtension(Me.Template))
+            Me.Label2.Text = "Vorlage :          " & System.IO.Path.GetFileName(Me.Template)
+            Me.ButtonAssi.Tag = System.IO.Path.GetExtension(Me.Template)
             'Erweiterung der Vorlage abspeichern
             If Data.seApp.ActiveDocumentType = 10 Then
                 ' Only a confirmed choice is remembered. It is stored as LastPar when the active
@@ -89,6 +91,7 @@ Friend Class CreateInPlacePartForm
             VorlagendateiAuswaehlen()
         End If
         Me.Label2.Text = "Vorlage :          " & System.IO.Path.GetFileName(Me.Template)
+        Me.ButtonAssi.Tag = System.IO.Path.GetExtension(Me.Template)
         ' The assistant takes its extension from the template, not from Filename.
         Me.frmAssiDateiname.Erweiterung = System.IO.Path.GetExtension(Me.Template)
         Me.frmAssiDateiname.Connection = Me.Connection
