@@ -51,6 +51,7 @@ Module Data
         If ConnState <> ConnectionState.Open Then
             Conn.Open()
         End If
+        Dim Transaction As SqlTransaction = Nothing
         Try
             Dim Command As SqlCommand
             ' The document is found by its full path, so a renamed or moved file gets a new row.
@@ -69,7 +70,8 @@ Module Data
                 ' old one.
                 If Not PreserveGuid Then
                     'Delete an existing database entry for this document
-                    Dim DeleteCommand As New SqlCommand("DELETE FROM DLM_SldEdgeDoks WHERE DokId = @DokId", Conn)
+                    Transaction = Conn.BeginTransaction()
+                    Dim DeleteCommand As New SqlCommand("DELETE FROM DLM_SldEdgeDoks WHERE DokId = @DokId", Conn, Transaction)
                     DeleteCommand.Parameters.Add("@DokId", SqlDbType.UniqueIdentifier).Value = DokID
                     DeleteCommand.ExecuteNonQuery()
                     'and create a new one
@@ -81,6 +83,7 @@ Module Data
                 End If
             End If
             Command.Connection = Conn
+            Command.Transaction = Transaction
 
             '.........................................................................
             Dim Ebenen As String() = GetEbenen(Doc)
@@ -192,6 +195,9 @@ Module Data
 
             ' Den Datensatz einfügen oder aktualisieren 
             Command.ExecuteNonQuery()
+            If Transaction IsNot Nothing Then
+                Transaction.Commit()
+            End If
 
             ' *** Benutzerdefinierte Eigenschaften speichern ***
             If PreserveGuid Then
@@ -233,7 +239,7 @@ Module Data
                     InsertLinksInDB(Conn, Doc, DokID)
             End Select
 
-            If Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.UsePreview) = False Then
+            If Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.UsePreview) = True Then
                 Try
                     ' Vorschau erstellen und in die Datenbank schreiben
                     AddSldEdgePreview(Conn, Doc, DokID)
@@ -248,7 +254,11 @@ Module Data
 
             ' Reached only when all the writes above succeeded.
             DLM.SetRevision(Now)
+            SaveDocToDB = CType(DokID, Guid)
         Finally
+            If Transaction IsNot Nothing Then
+                Transaction.Dispose()
+            End If
             If ConnState = ConnectionState.Closed Then
                 Conn.Close()
             End If
@@ -280,6 +290,8 @@ Module Data
 
             Dim PictureStream As System.IO.Stream = New System.IO.MemoryStream(PictureBytes, False)
             Dim PicturePreview As Bitmap = New Bitmap(PictureStream)
+            PicturePreview.Dispose()
+            PictureStream.Dispose()
 
             FastFinderCommons.DLM.AddPreview(PictureBytes, DokId, Doc.Filename, Conn)
         End If

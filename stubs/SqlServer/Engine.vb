@@ -80,22 +80,24 @@ Friend Class Engine
         End SyncLock
     End Function
 
-    ''' <summary>Runs a batch: one Result per statement until the first error, which comes back in err.</summary>
+    ''' <summary>
+    ''' Runs a batch: one Result per statement until the first error, which comes back in err. A session's open
+    ''' transaction (tx) holds its database open across requests; without one each batch opens it.
+    ''' </summary>
     Public Shared Function Execute(ByVal login As String, ByVal db As String, ByVal sql As String,
-                                   ByVal pars As Dictionary(Of String, Object), ByRef err As SqlError) As List(Of Result)
+                                   ByVal pars As Dictionary(Of String, Object), ByRef err As SqlError,
+                                   Optional ByVal tx As SqliteConnection = Nothing) As List(Of Result)
         Dim results As New List(Of Result)
         SyncLock Gate
             Dim e As New Engine(login, db, pars)
             Try
                 Dim statements As List(Of List(Of Tok)) = SplitStatements(Lex(sql))
                 If statements.Count = 0 Then Return results
-                Dim file As String = Nothing
-                If FindDatabase(db, file) Is Nothing Then Throw New SqlError(911, "Database '" & db & "' does not exist. Make sure that the name is entered correctly.")
-                e.Cn = OpenFile(file)
-                e.C = "main"
-                If Not String.Equals(db, "master", StringComparison.OrdinalIgnoreCase) Then
-                    e.Exec("ATTACH DATABASE @0 AS cat", MasterFile)
-                    e.C = "cat"
+                If tx Is Nothing Then
+                    e.Open()
+                Else
+                    e.Cn = tx
+                    e.C = If(String.Equals(db, "master", StringComparison.OrdinalIgnoreCase), "main", "cat")
                 End If
                 For Each statement As List(Of Tok) In statements
                     results.Add(e.Statement(statement))
@@ -107,11 +109,46 @@ Friend Class Engine
             Catch ex As Exception
                 err = New SqlError(50000, ex.Message)
             Finally
-                If e.Cn IsNot Nothing Then e.Cn.Dispose()
+                If e.Cn IsNot Nothing AndAlso tx Is Nothing Then e.Cn.Dispose()
             End Try
         End SyncLock
         Return results
     End Function
+
+    ''' <summary>Opens the database file, with the catalogue attached as "cat" unless it is master.</summary>
+    Private Sub Open()
+        Dim file As String = Nothing
+        If FindDatabase(Db, file) Is Nothing Then Throw New SqlError(911, "Database '" & Db & "' does not exist. Make sure that the name is entered correctly.")
+        Cn = OpenFile(file)
+        C = "main"
+        If Not String.Equals(Db, "master", StringComparison.OrdinalIgnoreCase) Then
+            Exec("ATTACH DATABASE @0 AS cat", MasterFile)
+            C = "cat"
+        End If
+    End Sub
+
+    ''' <summary>Begins a transaction (TM_BEGIN_XACT) on the database opened for it, which the session then hands to Execute.</summary>
+    Public Shared Function BeginTransaction(ByVal login As String, ByVal db As String) As SqliteConnection
+        SyncLock Gate
+            Dim e As New Engine(login, db, Nothing)
+            e.Open()
+            e.Exec("BEGIN")
+            Return e.Cn
+        End SyncLock
+    End Function
+
+    ''' <summary>Commits or rolls back a session's transaction and closes its database.</summary>
+    Public Shared Sub EndTransaction(ByVal tx As SqliteConnection, ByVal commit As Boolean)
+        SyncLock Gate
+            Try
+                Using cmd As New SqliteCommand(If(commit, "COMMIT", "ROLLBACK"), tx)
+                    cmd.ExecuteNonQuery()
+                End Using
+            Finally
+                tx.Dispose()
+            End Try
+        End SyncLock
+    End Sub
 
     ''' <summary>SQLite's message for a failed statement as the SQL Server error with the number callers test.</summary>
     Private Shared Function MapError(ByVal ex As SqliteException, ByVal drop As String) As SqlError

@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft SQL Server: one client connection speaking TDS 7.4 (MS-TDS) - PRELOGIN without
-' encryption, LOGIN7 with SQL authentication for any login, SQL batches and RPC sp_executesql, answered with
-' COLMETADATA/ROW/DONE and ERROR tokens.
+' encryption, LOGIN7 with SQL authentication for any login, SQL batches, RPC sp_executesql and local transactions,
+' answered with COLMETADATA/ROW/DONE and ERROR tokens.
 
 Friend Class TdsSession
 
@@ -14,6 +14,8 @@ Friend Class TdsSession
     Private PacketSize As Integer = 4096
     Private Login As String = ""
     Private Database As String = "master"
+    ''' <summary>The database of the open transaction, Nothing when none is open.</summary>
+    Private Tx As SqliteConnection
 
     Public Sub New(ByVal client As TcpClient)
         Me.Client = client
@@ -29,12 +31,13 @@ Friend Class TdsSession
                 If msg Is Nothing Then Exit Do
                 ' A pooled connection that is handed out again arrives with RESETCONNECTION (0x08/0x10) in the
                 ' status of its next request. Nothing of a request outlives it here - each one opens its database
-                ' afresh and no transaction stays open - so the session is already as sp_reset_connection leaves it.
+                ' afresh, and SqlClient ends a transaction before it pools the connection - so the session is already as sp_reset_connection leaves it.
                 Select Case type
                     Case &H12 : Send(PreloginReply())
                     Case &H10 : If Not DoLogin(msg) Then Exit Do
                     Case &H1 : Send(Batch(msg))
                     Case &H3 : Send(Rpc(msg))
+                    Case &HE : Send(TransactionRequest(msg))
                     Case &H6
                         Dim w As New TokenWriter()
                         w.Done(&HFD, &H20, 0, 0)     ' DONE_ATTN: the request was already answered in full
@@ -52,6 +55,7 @@ Friend Class TdsSession
                 Console.Error.WriteLine("session " & Spid & ": " & ex.ToString())
             End If
         Finally
+            If Tx IsNot Nothing Then Tx.Dispose()
             Client.Close()
         End Try
     End Sub
@@ -176,6 +180,37 @@ Friend Class TdsSession
         Return w.ToArray()
     End Function
 
+    ''' <summary>
+    ''' Transaction manager request: BEGIN (5), COMMIT (7) or ROLLBACK (8) of the session's local transaction, answered with
+    ''' ENVCHANGE 8, 9 or 10 carrying its 8-byte descriptor.
+    ''' </summary>
+    Private Function TransactionRequest(ByVal msg As Byte()) As Byte()
+        Dim request As Integer = BitConverter.ToUInt16(msg, SkipHeaders(msg))
+        Dim descriptor As Byte() = BitConverter.GetBytes(CLng(Spid))
+        Dim w As New TokenWriter()
+        Try
+            If request = 5 AndAlso Tx Is Nothing Then
+                Tx = Engine.BeginTransaction(Login, Database)
+                w.EnvChange(8, descriptor, {})
+            ElseIf (request = 7 OrElse request = 8) AndAlso Tx IsNot Nothing Then
+                Dim ending As SqliteConnection = Tx
+                Tx = Nothing
+                Engine.EndTransaction(ending, request = 7)
+                w.EnvChange(If(request = 7, 9, 10), {}, descriptor)
+            Else
+                Throw New SqlError(3902, "The transaction request " & request & " has no corresponding transaction state here.")
+            End If
+            w.Done(&HFD, 0, 0, 0)
+        Catch ex As SqlError
+            w.ErrorToken(ex.Number, ex.Severity, ex.Message)
+            w.Done(&HFD, 2, 0, 0)
+        Catch ex As SqliteException
+            w.ErrorToken(50000, 16, ex.Message)
+            w.Done(&HFD, 2, 0, 0)
+        End Try
+        Return w.ToArray()
+    End Function
+
     ''' <summary>RPC: sp_executesql by id (10) or name, with @stmt, @params and the typed parameter values.</summary>
     Private Function Rpc(ByVal msg As Byte()) As Byte()
         Dim p As Integer = SkipHeaders(msg)
@@ -225,7 +260,7 @@ Friend Class TdsSession
     ''' <summary>Runs the statements and writes their results: DONE (batch) or DONEINPROC + DONEPROC (RPC) with counts.</summary>
     Private Sub Respond(ByVal w As TokenWriter, ByVal sql As String, ByVal pars As Dictionary(Of String, Object), ByVal rpc As Boolean)
         Dim err As SqlError = Nothing
-        Dim results As List(Of Result) = Engine.Execute(Login, Database, sql, pars, err)
+        Dim results As List(Of Result) = Engine.Execute(Login, Database, sql, pars, err, Tx)
         For i As Integer = 0 To results.Count - 1
             Dim r As Result = results(i)
             If r.Cols IsNot Nothing Then
@@ -384,6 +419,11 @@ Friend Class TokenWriter
     Public Sub EnvChange(ByVal type As Integer, ByVal newValue As String, ByVal oldValue As String)
         B(&HE3) : U16(1 + 1 + newValue.Length * 2 + 1 + oldValue.Length * 2)
         B(type) : BVarchar(newValue) : BVarchar(oldValue)
+    End Sub
+
+    Public Sub EnvChange(ByVal type As Integer, ByVal newValue As Byte(), ByVal oldValue As Byte())
+        B(&HE3) : U16(1 + 1 + newValue.Length + 1 + oldValue.Length)
+        B(type) : B(newValue.Length) : Bytes(newValue) : B(oldValue.Length) : Bytes(oldValue)
     End Sub
 
     Public Sub EnvCollation()
