@@ -106,7 +106,7 @@ Partial Public Class E_Mail
             Dim Absender As New System.Net.Mail.MailAddress(mailfrom, vonAlias)
             Dim Recipient As New System.Net.Mail.MailAddress(an, anAlias)
 
-            Dim MailMessage As New System.Net.Mail.MailMessage(Absender, Recipient)
+            Using MailMessage As New System.Net.Mail.MailMessage(Absender, Recipient)
             MailMessage.Subject = Betreff
             MailMessage.Body = Mitteilung
 
@@ -119,7 +119,7 @@ Partial Public Class E_Mail
             SMTPpw = Data.Config.AsString(Configuration.ConfigItem.SMTPPassword_120, Nothing)
 
 
-            Dim SMTPClient As New System.Net.Mail.SmtpClient(SMTPhost)
+            Using SMTPClient As New System.Net.Mail.SmtpClient(SMTPhost)
             'Set the Delivery Method
             SMTPClient.DeliveryMethod = Net.Mail.SmtpDeliveryMethod.Network
 
@@ -131,6 +131,8 @@ Partial Public Class E_Mail
             End If
 
             SMTPClient.Send(MailMessage)
+            End Using
+            End Using
         Catch ex As Exception
             ' Errors from an invalid address or a failed send are shown here and not rethrown.
             Utils.ExceptionBox("E-Mail Versand", ex)
