@@ -143,11 +143,17 @@ Partial Friend Class FFDocument
             .UnSet("Custom", "DLM_Status")
             .Bearbeiter = Environment.UserName
             .Autor = Environment.UserName
-            ' RevBez is "0" here, so these setters skip their revision-specific keys and only
-            ' clear the DLM_ fields.
-            .RevisionAm = ""
-            .RevisionVon = ""
-            .RevText = ""
+            ' With Kopie, RevBez is "0" here, so these setters skip their revision-specific keys
+            ' and only clear the DLM_ fields. Otherwise the DLM_ fields are cleared directly.
+            If Kopie Then
+                .RevisionAm = ""
+                .RevisionVon = ""
+                .RevText = ""
+            Else
+                .UnSet("Custom", "DLM_Revision_am")
+                .SetPropertyByName("Custom", "DLM_Revision_von", "")
+                .SetPropertyByName("Custom", "DLM_Revision_Text", "")
+            End If
             .InArbeitAm = ""
             .InArbeitVon = ""
             .FreigegebenAm = ""
@@ -345,7 +351,7 @@ Partial Friend Class FFDocument
             For Each drive In fso.Drives
                 ' The prefix comparison ignores case. The first drive in Drives order that matches
                 ' wins.
-                If (Not drive.ShareName Is Nothing) AndAlso Filename.ToLower.StartsWith(drive.ShareName.ToLower) Then
+                If (Not drive.ShareName Is Nothing) AndAlso drive.ShareName.Length > 0 AndAlso Filename.ToLower.StartsWith(drive.ShareName.ToLower) Then
                     ' das Netzlaufwerk aus dem Dateinamen kratzen und das richtige Laufwerk davor klemmen
                     Dim share As String = drive.ShareName
                     If share.EndsWith("\\") Then
@@ -1102,7 +1108,12 @@ Partial Friend Class FFDocument
                 ' Gewicht ggf. aus Eigenschaften nehmen
                 _GewichtIsUpToDate = False
                 Try
-                    Gewicht = GetPropertyByName("Custom", "DLM_Gewicht", 0)
+                    Dim stored As Object = GetPropertyByName("Custom", "DLM_Gewicht", 0)
+                    If TypeOf stored Is String Then
+                        Gewicht = Decimal.Parse(CStr(stored), FastFinderCommons.Configuration.GetDecimalCulture)
+                    Else
+                        Gewicht = stored
+                    End If
                 Catch ex As Exception
                     Gewicht = 0
                 End Try
@@ -1223,7 +1234,7 @@ Partial Friend Class FFDocument
                 ' Variables are held in meters and main values in millimeters: 0.125 becomes
                 ' "125.000".
                 tmpVal = CDbl(vars.Translate(varname).Value * 1000)
-                SetHauptwert(hw, tmpVal)
+                SetHauptwert(hw, tmpVal.ToString("0.000", culture))
                 FromVariables = True
                 Return tmpVal.ToString("0.000", culture)
             Catch ex As Exception
