@@ -147,6 +147,7 @@ Partial Friend Class MetadatenForm
                 ' The message appears only when all 100 slots are used.
                 If NewIndex = -1 Then
                     MsgBox("Die maximale Anzahl an zusätzlichen Dokumenten ist erreicht.", MsgBoxStyle.Exclamation)
+                    Exit For
                 End If
 
                 AddZusDoku(filename, NewIndex)
@@ -173,11 +174,11 @@ Partial Friend Class MetadatenForm
         Dim cp As FFDocument.CustomProperty = LVI.Tag
         With LVI
             ' The row is rebuilt with the value in the second column and the type in the third.
-            ' The name is written last as the item text.
+            ' The name is written first as the item text.
             .SubItems.Clear()
+            .Text = cp.Name
             .SubItems.Add(cp.ValueAsString)
             .SubItems.Add(cp.TypeAsString)
-            .Text = cp.Name
         End With
     End Sub
 
