@@ -176,7 +176,7 @@ Friend Class NewRevisionForm
             Basename = System.IO.Path.GetFileNameWithoutExtension(OrigFilename)
 
             'Check if Original end with orig RevBez.
-            If Basename.EndsWith(OrigRevBez) Then
+            If Basename.EndsWith(OrigRevBez) AndAlso Basename.Length > OrigRevBez.Length Then
                 ' This is the character just before the revision suffix. It needs at least one
                 ' character in front of the suffix.
                 LastCharOfBasename = CType(Basename.Substring(Basename.Length - OrigRevBez.Length - 1, 1), Char)
