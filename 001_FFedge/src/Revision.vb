@@ -195,7 +195,7 @@ Partial Public Class SelRevisionsForm
         Get
             Dim result As New ArrayList
             For Each s As SelRevisionControl In Panel1.Controls
-                If s.Checked Then
+                If s.Checked AndAlso s.SelectedRevision IsNot Nothing Then
                     Dim l As Link = s.Tag
                     l.SelectedLink = s.SelectedRevision.Filename
                     result.Add(l)
@@ -228,6 +228,7 @@ Partial Public Class SelRevisionsForm
                         End While
                     Catch ex As Exception
                         Diagnostics.Debug.WriteLine(ex.ToString)
+                        Throw
                     Finally
                         Reader.Close()
                     End Try
