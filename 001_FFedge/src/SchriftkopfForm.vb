@@ -584,13 +584,16 @@ Friend Class SchriftkopfForm
                     If NurAend Then
 
                         ' The single row is placed MaxRevisionsIndex rows from the first, counted
-                        ' from index 0 rather than from StartRevision. For example, index 4 and
-                        ' height 0.005 give offset 0.02. Unlike the loop below, the name is not
+                        ' from StartRevision like the loop below. For example, index 4, start 2
+                        ' and height 0.005 give offset 0.01. Without a revision up to MaxRevBez,
+                        ' no row is drawn. Unlike the loop below, the name is not
                         ' passed through GetUserAlias and line feeds are kept.
-                        TB.Offset = MaxRevisionsIndex * TB.Hoehe * TB.nachunten
-                        TB.Text = GesamtRevision(isRevision, MaxRevisionsIndex)
-                        'Jede Zeile eine eigene Textbox
-                        MakeTextbox(Doc, TB)
+                        If MaxRevisionsIndex > -1 Then
+                            TB.Offset = (MaxRevisionsIndex - StartRevision) * TB.Hoehe * TB.nachunten
+                            TB.Text = GesamtRevision(isRevision, MaxRevisionsIndex)
+                            'Jede Zeile eine eigene Textbox
+                            MakeTextbox(Doc, TB)
+                        End If
 
                     Else
                         'die letzen X Revisionen zeichnen
@@ -827,9 +830,14 @@ Friend Class SchriftkopfForm
 
         ''gibt es beim Beispiel immer nur ein Blattformat , also nur einen Datensatz
 
-        XLSWrite(XLS, Index, PropKeys, DocHashItem)
-
-        XLSClose(XLS)
+        Try
+            XLSWrite(XLS, Index, PropKeys, DocHashItem)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+            Exit Sub
+        Finally
+            XLSClose(XLS)
+        End Try
 
 
 
@@ -871,6 +879,7 @@ Friend Class SchriftkopfForm
         Dim aTB As Object
 
         ' Schriftkopf zusammensetzen
+        Try
         For Each aTB In Drf.ActiveSheet.TextBoxes
 
             Dim FF_Text As String
@@ -928,8 +937,11 @@ Friend Class SchriftkopfForm
                 XLSWrite(XLS, Index, PropKeys, DocHashItem)
             End If
         Next
-
-        XLSClose(XLS)
+        Catch ex As Exception
+            MsgBox(ex.Message, MsgBoxStyle.Exclamation)
+        Finally
+            XLSClose(XLS)
+        End Try
 
         Close()
 
@@ -1176,6 +1188,7 @@ Friend Class SchriftkopfForm
                 FoundProvider = True
             End If
         End While
+        dataReader.Close()
         Trace.Unindent()
         Trace.WriteLine("Using : " & FoundedProvider)
         If FoundProvider = False Then
