@@ -167,7 +167,7 @@ Imports FFedge.Data
                                 ' extension. This is why ChangePrefix forces the postfix count to
                                 ' 0 in this mode.
                                 If Prefix.Text = "%" Then
-                                    If NewFilename.Length - 4 > AnzahlAlleStellen Then
+                                    If NewFilename.Length - 4 >= AnzahlAlleStellen Then
                                         NewPrefix = NewFilename.Substring(0, NewFilename.Length - AnzahlAlleStellen - 4)
                                         NewPrefixZahl = NewFilename.Substring(NewFilename.Length - AnzahlAlleStellen - 4, AnzahlAlleStellen)
                                     Else
@@ -213,12 +213,20 @@ Imports FFedge.Data
                 End Try
                 Prefix.EndUpdate()
                 Postfix.EndUpdate()
+                If AktFilenamenZahl > nTo.Value Then
+                    MsgBox("Im gewählten Bereich ist keine laufende Nummer mehr frei.", vbOKOnly + vbExclamation, "Bereich erschöpft")
+                    Return False
+                End If
+                Dim GenPrefix As String = Prefix.Text
+                If GenPrefix = "%" Then
+                    GenPrefix = ""
+                End If
                 If Postfix.Text = "%" Then
                     ' Format pads to N digits, for example 42 with "000" becomes "042". A "%"
                     ' postfix is a search wildcard and is never written into the name.
-                    lGenFilename = Prefix.Text & Format(AktFilenamenZahl, strFormatString) & lErweiterung
+                    lGenFilename = GenPrefix & Format(AktFilenamenZahl, strFormatString) & lErweiterung
                 Else
-                    lGenFilename = Prefix.Text & Format(AktFilenamenZahl, strFormatString) & Postfix.Text & lErweiterung
+                    lGenFilename = GenPrefix & Format(AktFilenamenZahl, strFormatString) & Postfix.Text & lErweiterung
                 End If
                 Return True
             Finally
@@ -495,7 +503,6 @@ Imports FFedge.Data
 
     Private Sub frmAssiDateiname_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         If Config.AsInteger(ConfigItem.FileNameMode, Nothing) = 0 Then
-            Prefix.Text = Config.AsString(ConfigItem.Prefix_Chars, Nothing)
             Me.rbLfdNr.Checked = True
         ElseIf Config.AsInteger(ConfigItem.FileNameMode, Nothing) = 1 Then
             Me.rbDatum.Checked = True
@@ -515,6 +522,9 @@ Imports FFedge.Data
         Me.PrefixAnzahlStellen.Value = Config.AsInteger(ConfigItem.LfdNr_Prefix, Nothing)
         Me.LfdNummerAnzahlStellen.Value = Config.AsInteger(ConfigItem.LfdNr_Anzahl, Nothing)
         Me.PostfixAnzahlStellen.Value = Config.AsInteger(ConfigItem.LfdNr_Postfix, Nothing)
+        If Config.AsInteger(ConfigItem.FileNameMode, Nothing) = 0 Then
+            Prefix.Text = Config.AsString(ConfigItem.Prefix_Chars, Nothing)
+        End If
 
         Dim TooltipPrefix As String = "Bei _ als Platzhalter wird über alle Pre/Postfixe gesucht, sonst über den eingegebenen." & vbCr & _
                                       "Nach Erzeugen der Liste stehen die möglichen Pre/Postfixe in der DropDown Liste zur Auswahl." & vbCr & _
