@@ -362,7 +362,7 @@ Public Class AddToDBForm
             Dim FSO As New Scripting.FileSystemObject
 
             For Each Drive As Scripting.Drive In FSO.Drives
-                If Not Drive.ShareName Is Nothing AndAlso Filename.StartsWith(Drive.ShareName) Then
+                If Not String.IsNullOrEmpty(Drive.ShareName) AndAlso Filename.StartsWith(Drive.ShareName) Then
                     Return Drive.DriveLetter & ":" & Filename.Substring(Drive.ShareName.Length)
                 End If
             Next
@@ -628,10 +628,10 @@ Public Class AddToDBForm
     End Structure
 
     Private Function AddSldEdgeDoks(ByVal conn As SqlClient.SqlConnection, ByVal strfilename As String, ByRef newGuid As Guid, ByVal oRevManager As RevisionManager.Application) As String
+        Dim oPropSets As New SolidEdgeFileProperties.PropertySets
         Try
             'InfoKeys der einzelnen Attribute festlegen
             '***********************************************************************************************************
-            Dim oPropSets As New SolidEdgeFileProperties.PropertySets
             Dim strPropName As String
             Dim strDokBez As String
             Dim strRevBez As String
@@ -1005,6 +1005,11 @@ Public Class AddToDBForm
         Catch ex As Exception
             AddSldEdgeDoks = ex.Message
             Exit Function
+        Finally
+            Try
+                oPropSets.Close()
+            Catch
+            End Try
         End Try
 
         Return Nothing
@@ -1046,7 +1051,9 @@ Public Class AddToDBForm
     End Function
 
     Private Function GetStringPropById(ByVal oPropSets As SolidEdgeFileProperties.PropertySets, ByVal SetName As String, ByVal ID As Object) As String
-        Return GetProp(oPropSets, SetName, ID, False).ToString
+        Dim Value As Object = GetProp(oPropSets, SetName, ID, False)
+        If Value Is Nothing Then Return ""
+        Return Value.ToString
     End Function
 
     Private Sub InsertLinksInDB(ByVal AssembNotDraft As Boolean, ByVal conn As SqlClient.SqlConnection, ByVal strfilename As String, ByVal docId As Guid, ByVal oRevManager As RevisionManager.Application)

@@ -33,6 +33,11 @@ Namespace SolidEdgeFileProperties
             data = DocumentFile.Load(Filename, True)
         End Sub
 
+        ''' <summary>Releases the file's property sets.</summary>
+        Public Sub Close()
+            data = Nothing
+        End Sub
+
         Default Public ReadOnly Property Item(Name As String) As Properties
             Get
                 Return New Properties(data.GetSet(Name))
