@@ -401,7 +401,7 @@ Partial Public Class ConfigForm
             ' Only single users (tag -1) can be removed. Group rows stay. The entries are removed
             ' only from TempConfig.
             If CInt(Item.Tag) = -1 Then
-                Dim ergebnis As MsgBoxResult = MsgBox(String.Format("Benutzer '{0}' unwiederruflich löschen?", Item.Text), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, "Bestätigen")
+                Dim ergebnis As MsgBoxResult = MsgBox(String.Format("Benutzer '{0}' unwiederruflich löschen?", Item.Text), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Bestätigen")
                 If ergebnis = MsgBoxResult.Yes Then
                     Dim which() As ConfigItem
                     which = CType([Enum].GetValues(GetType(ConfigItem)), ConfigItem())
