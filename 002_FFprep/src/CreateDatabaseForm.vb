@@ -68,7 +68,7 @@ Public Class CreateDatabaseForm
             Dim dbPath As String = Me.TextBoxDBFolder.Text
             If Not System.IO.Directory.Exists(dbPath) Then
                 If MsgBox("Der Ordner existiert nicht. Soll der Ordner erstellt werden?", _
-                    MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.Critical, "Ordner existiert nicht") = MsgBoxResult.Yes Then
+                    MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Ordner existiert nicht") = MsgBoxResult.Yes Then
                     Try
                         System.IO.Directory.CreateDirectory(dbPath)
                     Catch ex As Exception
@@ -167,28 +167,35 @@ Public Class CreateDatabaseForm
         Me.PictureBox3.Visible = False
     End Sub
 
+    Private _FontBold As System.Drawing.Font
+
+    Private Sub CreateDatabaseForm_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        If Not _FontBold Is Nothing Then _FontBold.Dispose()
+        _FontBold = Nothing
+    End Sub
+
     ''' <summary>
     ''' BeginNotEnd True bolds the step label; False shows the step's picture. Stages other than 1
     ''' to 3 only repaint.
     ''' </summary>
     Private Sub DisplayProgress(ByVal BeginNotEnd As Boolean, ByVal Stage As Integer)
-        Dim fontBold As New System.Drawing.Font(Me.Font, FontStyle.Bold)
+        If _FontBold Is Nothing Then _FontBold = New System.Drawing.Font(Me.Font, FontStyle.Bold)
         Select Case Stage
             Case 1
                 If BeginNotEnd Then
-                    Me.LabelStep1.Font = fontBold
+                    Me.LabelStep1.Font = _FontBold
                 Else
                     Me.PictureBox1.Visible = True
                 End If
             Case 2
                 If BeginNotEnd Then
-                    Me.LabelStep2.Font = fontBold
+                    Me.LabelStep2.Font = _FontBold
                 Else
                     Me.PictureBox2.Visible = True
                 End If
             Case 3
                 If BeginNotEnd Then
-                    Me.LabelStep3.Font = fontBold
+                    Me.LabelStep3.Font = _FontBold
                 Else
                     Me.PictureBox3.Visible = True
                 End If
