@@ -158,7 +158,9 @@ Public Class CreatePreviewsForm
                         Dim ByteArray() As Byte = FastFinderCommons.DLM.CreatePreview(s.Filename, seApp)
                         'Anzeigen:
                         Dim bm As Bitmap = New Bitmap(New IO.MemoryStream(ByteArray, False))
+                        Dim oldImage As Image = PictureBox1.Image
                         PictureBox1.Image = bm
+                        If Not oldImage Is Nothing Then oldImage.Dispose()
                         'Eintragen:
                         FastFinderCommons.DLM.AddPreview(ByteArray, s.DokId, s.Filename, conn)
                         PreviewsCreatedCount += 1
@@ -175,6 +177,9 @@ Public Class CreatePreviewsForm
                         seApp.Quit()
                     End If
 
+                Else
+                    PreviewsErrors.Add(New AddToDBForm.FileError(s.Filename, "Solid Edge konnte nicht gestartet werden."))
+                    Timer1.Enabled = True
                 End If
             Else
                 Me.Close()
