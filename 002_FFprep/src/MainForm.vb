@@ -101,7 +101,11 @@ Public Class MainForm
     ''' </summary>
     ''' <param name="ServerName">The new servername</param>
     Private Sub UseNewServer(ByVal ServerName As String)
-        Dim userIsAdmin As Boolean = IsAdmin(ServerName)
+        Dim userIsAdmin As Boolean = False
+        Try
+            userIsAdmin = IsAdmin(ServerName)
+        Catch
+        End Try
         ' The text box must hold the new name before UpdateCreateDeleteButtonText runs, because
         ' that method reads the server from it.
         TextBoxServer.Text = ServerName
@@ -206,6 +210,8 @@ Public Class MainForm
                 Return True
             Catch
                 Return False
+            Finally
+                newserver.Close()
             End Try
 
         Finally
@@ -252,6 +258,7 @@ Public Class MainForm
                 bcp.DataFilePath = filename
                 bcp.DataFileType = SQLDMO.SQLDMO_DATAFILE_TYPE.SQLDMODataFile_Default
                 'Write data to BulkCopy
+                Try
                 For Each dbs As SQLDMO.Database In svr.Databases
                     If dbs.Name = DLM.DatabaseName Then
                         For Each tbl As SQLDMO.Table In dbs.Tables
@@ -265,6 +272,9 @@ Public Class MainForm
                         Exit For
                     End If
                 Next dbs
+                Finally
+                    svr.Close()
+                End Try
             End With
         Catch ex As Exception
             Utils.ExceptionBox("Unerwarteter Fehler", ex)
@@ -292,6 +302,7 @@ Public Class MainForm
                     bcp.DataFilePath = filename
                     bcp.DataFileType = SQLDMO.SQLDMO_DATAFILE_TYPE.SQLDMODataFile_Default
                     'Read data from BulkCopy
+                    Try
                     For Each dbs As SQLDMO.Database In svr.Databases
                         If dbs.Name = DLM.DatabaseName Then
                             For Each tbl As SQLDMO.Table In dbs.Tables
@@ -310,6 +321,9 @@ Public Class MainForm
                             Exit For
                         End If
                     Next dbs
+                    Finally
+                        svr.Close()
+                    End Try
                 End If
             End With
 
@@ -436,6 +450,8 @@ Public Class MainForm
         End With
 
         DLM = GetDLM()
+        ' GetDLM has already shown a message when it returns Nothing.
+        If DLM Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Try
@@ -577,6 +593,10 @@ Public Class MainForm
             Utils.ExceptionBox("Die Blattformate können nicht eingelesen werden.", ex)
             Return
         End Try
+        If OleDbDataReader Is Nothing Then
+            MsgBox("Die Blattformate können nicht eingelesen werden.", MsgBoxStyle.Critical, "Fehler")
+            Return
+        End If
 
         Dim readFailed As Integer = 0
         Dim readSuccessful As Integer = 0
@@ -1223,6 +1243,7 @@ Public Class MainForm
                                     iIndx = i + 1
                                     Do While iIndx < 5
                                         aiKatKey(iIndx) = -1
+                                        aiKatValueLast(iIndx) = ""
                                         iIndx += 1
                                     Loop
                                     AddLineKat(DLM.sqlConnection, iKatGruppe, aiKatKey(0), aiKatKey(1), aiKatKey(2), aiKatKey(3), aiKatKey(4), aiKatValue(i), iHauptWert)
@@ -1263,6 +1284,8 @@ Public Class MainForm
 
         Catch ex As Exception
             Utils.ExceptionBox("Fehler beim Einlesen der Kategorien.", ex)
+        Finally
+            If DLM IsNot Nothing Then DLM.sqlConnection.Close()
         End Try
     End Sub
 
@@ -1553,6 +1576,7 @@ Public Class MainForm
             Loop
         Finally
             dsReader.Close()
+            DLM.sqlConnection.Close()
         End Try
         dsReader = Nothing
         XLSClose(XLSKategorie)
@@ -1562,7 +1586,6 @@ Public Class MainForm
         ' Fülle Menu mit allen vorhandenen Usern
         Dim DLM As DLM = GetDLM()
 
-        ' Die Connection aufrecht erhalten!
         Dim sqlcmd As String = "Select DISTINCT Benutzer FROM DLM_Ini2"
         ' DISTINCT lists each stored user once, and rows with an empty Benutzer are skipped below.
         Dim cmd As New SqlClient.SqlCommand(sqlcmd, DLM.sqlConnection)
@@ -1579,6 +1602,8 @@ Public Class MainForm
                 ContextMenuUserName.MenuItems.Add(username)
             End If
         Loop
+        dsReader.Close()
+        DLM.sqlConnection.Close()
         dsReader = Nothing
 
         For Each MenuItem In ContextMenuUserName.MenuItems
@@ -1843,9 +1868,16 @@ Public Class MainForm
                         MsgBox(String.Format("Die FastFinder-Datenbank '{0}' konnte auf dem ausgewählten Server '{1}' nicht gefunden werden. Zum Erstellen der Datenbank sind jedoch Administrator-Rechte erforderlich, die Sie nicht besitzen.", DLM.DatabaseName, ServerName), MsgBoxStyle.Exclamation, "Datenbank nicht gefunden")
                         Return Nothing
                     End If
+                Catch probeEx As SqlClient.SqlException When probeEx Is sqlEx
+                    Throw
                 Catch connectEx As Exception
                     MsgBox(String.Format("Mit dem Server '{0}' konnte keine Verbindung aufgebaut werden. Möglicherweise existiert der Server nicht, oder Sie haben keine Zugriffsrechte. (Meldung: {1})", ServerName, connectEx.Message), MsgBoxStyle.Critical, "Keine Verbindung zum Server")
                     Return Nothing
+                Finally
+                    Try
+                        server.Close()
+                    Catch
+                    End Try
                 End Try
             End Try
             ' This is also reached after the database was created, so the caller continues with
@@ -1918,9 +1950,11 @@ Public Class MainForm
                 If schemaTable.Rows.Count > 0 Then
                     Tablename = CStr(schemaTable.Rows(0)("TABLE_NAME"))
                 Else
+                    connection.Close()
                     Return Nothing
                 End If
             Catch ex As Exception
+                connection.Close()
                 Return Nothing
             End Try
         End If
@@ -1936,6 +1970,7 @@ Public Class MainForm
             ' the Excel file, and callers never hold the connection.
             reader = cmd.ExecuteReader(CommandBehavior.CloseConnection)
         Catch ex As Exception
+            connection.Close()
             Return Nothing
         End Try
         Return reader
@@ -1964,6 +1999,7 @@ Public Class MainForm
         Dim xlsDLM As DLM = GetDLM()
         Dim config As New ConfigClass()
         config.Load(xlsDLM.sqlConnection, xlsDLM.LoginName)
+        xlsDLM.sqlConnection.Close()
         Dim connectionString As String = XLSConnectionString(FileName, False)
         Dim connection As New OleDb.OleDbConnection(connectionString)
         connection.Open()
