@@ -130,11 +130,11 @@ Public Class WizardForm
     End Sub
 
     Protected Overridable Function GetNextPage() As System.Windows.Forms.TabPage
-        Return PagesControl.TabPages(CurrentPage.TabIndex + 1)
+        Return PagesControl.TabPages(PagesControl.TabPages.IndexOf(CurrentPage) + 1)
     End Function
 
     Protected Overridable Function GetPreviousPage() As System.Windows.Forms.Control
-        Return PagesControl.TabPages(CurrentPage.TabIndex - 1)
+        Return PagesControl.TabPages(PagesControl.TabPages.IndexOf(CurrentPage) - 1)
     End Function
 
     Private Sub PanelPages_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles PanelPages.Layout
@@ -158,7 +158,7 @@ Public Class WizardForm
         ' Ctrl+Tab would switch pages directly, bypassing the CurrentPage setter and its events.
         If ActiveControl Is PagesControl OrElse PagesControl.Contains(ActiveControl) Then
             ' Disable Ctrl+Tab and Shift+Ctrl+Tab:
-            If (keyData And (Keys.Control Or Keys.Tab)) = (Keys.Control Or Keys.Tab) Then
+            If (keyData And Keys.KeyCode) = Keys.Tab AndAlso (keyData And Keys.Control) = Keys.Control Then
                 Return True
             End If
         End If
