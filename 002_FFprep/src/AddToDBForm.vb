@@ -1266,8 +1266,9 @@ Public Class AddToDBForm
         Benennung3 = GetCustomPropertyString(CustomProperties, Config.AsString(ConfigItem.PartName3))
 
         Try
-            ' CDbl parses with the current culture. An empty or unparseable weight becomes 0.
-            dblGewicht = CDbl(GetCustomPropertyString(CustomProperties, "DLM_Gewicht"))
+            ' The weight is stored as text in the configured decimal culture. An empty or unparseable
+            ' weight becomes 0.
+            dblGewicht = Double.Parse(GetCustomPropertyString(CustomProperties, "DLM_Gewicht"), FastFinderCommons.Configuration.GetDecimalCulture)
         Catch
             dblGewicht = 0
         End Try
