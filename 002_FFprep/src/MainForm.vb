@@ -662,6 +662,7 @@ Public Class MainForm
             End If
         End With
         DLM = GetDLM()
+        If DLM Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Try
@@ -763,6 +764,7 @@ Public Class MainForm
 
         TableName = "DLM_Schriftkopf"
         Dim DLM As DLM = GetDLM()
+        If DLM Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Try
@@ -997,6 +999,7 @@ Public Class MainForm
         End With
 
         DLM = GetDLM()
+        If DLM Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Try
@@ -1631,6 +1634,7 @@ Public Class MainForm
         End With
 
         Dim DLM As DLM = GetDLM()
+        If DLM Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Try
@@ -1730,6 +1734,7 @@ Public Class MainForm
             End If
         End With
         DLM = GetDLM()
+        If DLM Is Nothing Then Exit Sub
 
         Me.Cursor = Cursors.WaitCursor
         Try
