@@ -869,6 +869,10 @@ Public Class MainForm
             MsgBox(ex.Message & DatabaseUsers.CrLf & "Die Eigenschaften Vorlagen können nicht eingelesen werden.", MsgBoxStyle.Critical, "Fehler")
             Return
         End Try
+        If OleDbDataReader Is Nothing Then
+            MsgBox("Die Eigenschaften Vorlagen können nicht eingelesen werden.", MsgBoxStyle.Critical, "Fehler")
+            Return
+        End If
         Dim i As Integer ' ReaderColumn
         Dim readSuccessful As Integer = 0
 
