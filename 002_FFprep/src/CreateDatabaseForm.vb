@@ -86,7 +86,7 @@ Public Class CreateDatabaseForm
             If (System.IO.File.Exists(System.IO.Path.Combine(dbPath, DBFileName)) OrElse _
                 System.IO.File.Exists(System.IO.Path.Combine(dbPath, DBLogFileName))) AndAlso _
                 MsgBox(String.Format("Mindestens eine der Datenbankdateien {0} und {1} existieren in dem angegebenen Ordner bereits. Sollen die Dateien unwiederruflich gelöscht werden?", DBFileName, DBLogFileName), _
-                MsgBoxStyle.YesNo Or MsgBoxStyle.Question Or MsgBoxStyle.Critical, "Löschen bestätigen") = MsgBoxResult.Yes Then
+                MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Löschen bestätigen") = MsgBoxResult.Yes Then
                 Try
                     ' File.Delete does not throw for a missing file, so both calls can run when
                     ' only one file exists. If the second delete fails, the first file is already
