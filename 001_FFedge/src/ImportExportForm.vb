@@ -606,6 +606,7 @@ Friend Class ImportExportForm
                 hasProvider = True
             End If
         End While
+        reader.Close()
         Trace.Unindent()
         Trace.WriteLine("Using : " + provider)
 

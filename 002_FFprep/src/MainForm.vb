@@ -2160,6 +2160,7 @@ Public Class MainForm
                 found = True
             End If
         Loop
+        reader.Close()
         Trace.Unindent()
         Trace.WriteLine("Using : " & provider)
 
