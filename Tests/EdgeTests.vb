@@ -26,6 +26,7 @@ Public Class EdgeTests
         config.AsString(ConfigItem.WatchFolder, Login) = dir
         config.AsString(ConfigItem.Data_DefaultTemplate_InPlace, Login) = Path.Combine(dir, "Vorlage.par")
         config.AsBoolean(ConfigItem.Data_IsShowReviewLayer_Drawing_ON_OFF, Login) = True
+        config.AsBoolean(ConfigItem.UsePreview, Login) = True
         config.AsString(ConfigItem.EMail, Split(Login, "\")(0) & "\pruefer") = "pruefer@example.com"
         config.AsString(ConfigItem.SMTPHost_118, Login) = "localhost"
         config.AsString(ConfigItem.DefaultSenderEMail_117, Login) = "konstrukteur@example.com"
@@ -178,6 +179,10 @@ Public Class EdgeTests
         Dim revision As String = Path.Combine(Folder, "r" & n & "-2.par")
         Assert.Contains(Line("DLM_Revision_Text", "Bohrung"), File.ReadAllText(revision))
         Assert.Equal("R-" & n & "|2|Bohrung", Row("DokuBez, RevBez, Revision_Text", revision))
+        ' A file whose name is just its revision opens the form too.
+        Dim bare As String = NewDocument("Q" & n & ".par", "Set|ProjectInformation", "Property|2|30|Document Number|Q-" & n, "Property|3|30|Revision|Q" & n)
+        Run(bare, Command(6), Fill("NewRevisionForm", "ButtonOK", "tbRevision=2", "TextBoxFilename=q" & n & "-2.par"))
+        Assert.Equal("Q-" & n & "|2", Row("DokuBez, RevBez", Path.Combine(Folder, "q" & n & "-2.par")))
     End Sub
 
     <Fact>
@@ -267,6 +272,22 @@ Public Class EdgeTests
         Dim part As String = NewDocument("d" & n & ".par", "Set|ProjectInformation", "Property|2|30|Document Number|D-" & n)
         Run(part, Command(10))
         Assert.Equal("D-" & n & "|d" & n & ".par|.par", Row("DokuBez, Dateiname, Typ", part))
+        Assert.Single(Query("SELECT p.DokID FROM DLM_SldEdgeDoksPreview p JOIN DLM_SldEdgeDoks d ON d.DokID = p.DokID WHERE d.filename = @p0", part))
+    End Sub
+
+    <Fact>
+    Public Sub Command10_InDB_ValuesReadInTheDecimalCulture_FailedSaveKeepsTheRow()
+        Dim n As String = Id()
+        ' Without a model the stored weight counts; a variable gives main value A in mm.
+        Dim part As String = NewDocument("w" & n & ".par", "Set|Custom", "Property|2|30|DLM_Gewicht|1,5", "Variable|Hauptwert_A|0.1255")
+        Run(part, Command(10))
+        Assert.Equal("1.500000|125500.000", Row("Gewicht, hwa", part))
+        Assert.Contains(Line("DLM_Hauptwert_A", "125,500"), File.ReadAllText(part))
+        ' A date the server cannot take makes the save fail; the document's row stays as it was.
+        Dim failing As String = NewDocument("f" & n & ".par", "Set|Custom", "Property|2|30|DLM_Kategorisiert_am|31.12.2026 10:00")
+        Query("INSERT INTO DLM_SldEdgeDoks (DokID, DokuBez, Typ, filename) VALUES (@p0, @p1, '.par', @p2)", Guid.NewGuid(), "F-" & n, failing)
+        Run(failing, Command(10), Message("Speichern in Datenbank"))
+        Assert.Equal("F-" & n, Row("DokuBez", failing))
     End Sub
 
     <Fact>

@@ -26,6 +26,7 @@ Public Class PrepTests
         File.WriteAllText(part, "Set" & vbTab & "Custom" & vbLf &
             "Property" & vbTab & "2" & vbTab & "30" & vbTab & "DLM_ArtikelNr" & vbTab & "A-100" & vbLf &
             "Property" & vbTab & "3" & vbTab & "30" & vbTab & "WerkstoffNorm" & vbTab & "DIN 17100" & vbLf &
+            "Property" & vbTab & "4" & vbTab & "30" & vbTab & "DLM_Gewicht" & vbTab & "1,5" & vbLf &
             "Set" & vbTab & "ProjectInformation" & vbLf &
             "Property" & vbTab & "2" & vbTab & "30" & vbTab & "Document Number" & vbTab & "Welle" & vbLf &
             "Property" & vbTab & "3" & vbTab & "30" & vbTab & "Revision" & vbTab & "01" & vbLf)
@@ -120,7 +121,7 @@ Public Class PrepTests
         RunFFprep(AddDocumentsSteps(folder, 3).Concat({MainShows("Entfernen", Close:=True)}).ToArray())
 
         Assert.Equal({"Getriebe.asm", "Welle.dft", "Welle.par"}, Documents(folder))
-        Assert.Equal("A-100|Welle|01|Proj|Sub", Query("SELECT ArtikelNr, DokuBez, RevBez, EbeneA, EbeneB FROM DLM_SldEdgeDoks WHERE filename = @p0", part).Single())
+        Assert.Equal("A-100|Welle|01|Proj|Sub|1.500000", Query("SELECT ArtikelNr, DokuBez, RevBez, EbeneA, EbeneB, Gewicht FROM DLM_SldEdgeDoks WHERE filename = @p0", part).Single())
         Assert.Equal("DIN 17100", Query("SELECT b.Wert FROM DLM_SldEdgeDoksBenutzDef b, DLM_SldEdgeDoks d WHERE b.DokID = d.DokID AND d.filename = @p0 AND b.Name = 'WerkstoffNorm'", part).Single())
         Assert.Equal(part, Query("SELECT v.Partfilename FROM DLM_VerbAssembPart v, DLM_SldEdgeDoks d WHERE v.AssembDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Getriebe.asm")).Single())
         Assert.Equal(part, Query("SELECT v.Modellfilename FROM DLM_VerbDraftModell v, DLM_SldEdgeDoks d WHERE v.DraftDokId = d.DokID AND d.filename = @p0", Path.Combine(folder, "Welle.dft")).Single())
