@@ -21,8 +21,8 @@ Partial Class SchriftkopfForm
     Private WithEvents rdbGesamt As System.Windows.Forms.RadioButton
     Private WithEvents ButtonOK As System.Windows.Forms.Button
     Private WithEvents ButtonCancel As System.Windows.Forms.Button
-    Private WithEvents lblVorlage As System.Windows.Forms.Label
     Private WithEvents lblHintergrundblatt As System.Windows.Forms.Label
+    Private WithEvents lblVorlage As System.Windows.Forms.Label
     Private WithEvents Label8 As System.Windows.Forms.Label
     Private WithEvents Label7 As System.Windows.Forms.Label
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -49,8 +49,8 @@ Partial Class SchriftkopfForm
         Me.Label3 = New System.Windows.Forms.Label
         Me.Label1 = New System.Windows.Forms.Label
         Me.cbTabelle = New System.Windows.Forms.ComboBox
-        Me.lblHintergrundblatt = New System.Windows.Forms.Label
         Me.lblVorlage = New System.Windows.Forms.Label
+        Me.lblHintergrundblatt = New System.Windows.Forms.Label
         Me.Label8 = New System.Windows.Forms.Label
         Me.Label7 = New System.Windows.Forms.Label
         Me.GroupBox1 = New System.Windows.Forms.GroupBox
@@ -90,8 +90,8 @@ Partial Class SchriftkopfForm
         Me.GroupBox2.Controls.Add(Me.Label3)
         Me.GroupBox2.Controls.Add(Me.Label1)
         Me.GroupBox2.Controls.Add(Me.cbTabelle)
-        Me.GroupBox2.Controls.Add(Me.lblHintergrundblatt)
         Me.GroupBox2.Controls.Add(Me.lblVorlage)
+        Me.GroupBox2.Controls.Add(Me.lblHintergrundblatt)
         Me.GroupBox2.Controls.Add(Me.Label8)
         Me.GroupBox2.Controls.Add(Me.Label7)
         Me.GroupBox2.FlatStyle = System.Windows.Forms.FlatStyle.System
@@ -153,29 +153,29 @@ Partial Class SchriftkopfForm
         Me.cbTabelle.Size = New System.Drawing.Size(362, 21)
         Me.cbTabelle.TabIndex = 0
         '
-        'lblHintergrundblatt
-        '
-        Me.lblHintergrundblatt.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
-                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.lblHintergrundblatt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
-        Me.lblHintergrundblatt.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblHintergrundblatt.Location = New System.Drawing.Point(96, 16)
-        Me.lblHintergrundblatt.Name = "lblHintergrundblatt"
-        Me.lblHintergrundblatt.Size = New System.Drawing.Size(274, 18)
-        Me.lblHintergrundblatt.TabIndex = 19
-        Me.lblHintergrundblatt.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
-        '
         'lblVorlage
         '
         Me.lblVorlage.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.lblVorlage.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
         Me.lblVorlage.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.lblVorlage.Location = New System.Drawing.Point(96, 40)
+        Me.lblVorlage.Location = New System.Drawing.Point(96, 16)
         Me.lblVorlage.Name = "lblVorlage"
         Me.lblVorlage.Size = New System.Drawing.Size(274, 18)
-        Me.lblVorlage.TabIndex = 20
+        Me.lblVorlage.TabIndex = 19
         Me.lblVorlage.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'lblHintergrundblatt
+        '
+        Me.lblHintergrundblatt.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.lblHintergrundblatt.BorderStyle = System.Windows.Forms.BorderStyle.FixedSingle
+        Me.lblHintergrundblatt.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.lblHintergrundblatt.Location = New System.Drawing.Point(96, 40)
+        Me.lblHintergrundblatt.Name = "lblHintergrundblatt"
+        Me.lblHintergrundblatt.Size = New System.Drawing.Size(274, 18)
+        Me.lblHintergrundblatt.TabIndex = 20
+        Me.lblHintergrundblatt.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
         '
         'Label8
         '

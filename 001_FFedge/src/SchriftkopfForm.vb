@@ -150,19 +150,16 @@ Friend Class SchriftkopfForm
                 MsgBox("Dieses Dokument wurde noch nicht gespeichert. Einige Textboxen erhalten keine sinnvollen Daten!", MsgBoxStyle.Information, "Information")
             End If
 
-            ' By position, lblHintergrundblatt sits beside the "Vorlage:" caption and lblVorlage
-            ' beside "Hintergrundblatt:". Each label therefore shows the value matching its
-            ' caption, not its name.
             If document.Vorlage = "" Then
-                lblHintergrundblatt.Text = ""
+                lblVorlage.Text = ""
             Else
-                lblHintergrundblatt.Text = document.Vorlage
+                lblVorlage.Text = document.Vorlage
             End If
 
             If Blattformat = "" Then
-                lblVorlage.Text = ""
+                lblHintergrundblatt.Text = ""
             Else
-                lblVorlage.Text = Blattformat
+                lblHintergrundblatt.Text = Blattformat
             End If
 
             ' Alle vorhandenen Schriftkopftabellen in die Auswahl übernehmen
