@@ -737,7 +737,7 @@ Public Class Addin
                 folder = obj.ToString()
             End If
 
-            If Data.seApp.ActiveDocumentType = CType(10, SolidEdgeFramework.DocumentTypeConstants) Then
+            If Data.seApp.ActiveDocumentType = SolidEdgeFramework.DocumentTypeConstants.igSyncAssemblyDocument Then
                 Template = Data.Config.AsString(ConfigItem.Data_DefaultTemplate_Part)
                 If Template = "" Then
                     If folder = "" Then

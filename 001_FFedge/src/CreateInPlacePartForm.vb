@@ -74,9 +74,9 @@ Friend Class CreateInPlacePartForm
             Me.Label2.Text = "Vorlage :          " & System.IO.Path.GetFileName(Me.Template)
             Me.ButtonAssi.Tag = System.IO.Path.GetExtension(Me.Template)
             'Erweiterung der Vorlage abspeichern
-            If Data.seApp.ActiveDocumentType = 10 Then
+            If Data.seApp.ActiveDocumentType = SolidEdgeFramework.DocumentTypeConstants.igSyncAssemblyDocument Then
                 ' Only a confirmed choice is remembered. It is stored as LastPar when the active
-                ' document type is 10, otherwise as LastPsm.
+                ' document is a synchronous assembly, otherwise as LastPsm.
                 Data.Config.AsString(ConfigItem.LastPar, Nothing) = Me.Template
             Else
                 Data.Config.AsString(ConfigItem.LastPsm, Nothing) = Me.Template
