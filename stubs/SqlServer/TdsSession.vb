@@ -31,7 +31,8 @@ Friend Class TdsSession
                 If msg Is Nothing Then Exit Do
                 ' A pooled connection that is handed out again arrives with RESETCONNECTION (0x08/0x10) in the
                 ' status of its next request. Nothing of a request outlives it here - each one opens its database
-                ' afresh, and SqlClient ends a transaction before it pools the connection - so the session is already as sp_reset_connection leaves it.
+                ' afresh, and SqlClient ends a transaction before it pools the connection - so the session is
+                ' already as sp_reset_connection leaves it.
                 Select Case type
                     Case &H12 : Send(PreloginReply())
                     Case &H10 : If Not DoLogin(msg) Then Exit Do
